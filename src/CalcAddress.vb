@@ -19,7 +19,7 @@ Public Class CalcAddress
     ''' Checks made before the tool is used: exactly one street must be selected. An address point
     ''' that already has a HouseNum offers a switch to the edit tool instead.
     ''' </summary>
-    Protected Sub OnClick()
+    Protected Overrides Sub OnActivate()
         'Get current map document
         Dim mxDoc As IMxDocument = CType(My.ArcMap.Application.Document, IMxDocument)
         'Get the current active view (focus map)
