@@ -1,0 +1,103 @@
+Imports System.IO
+Imports System.Reflection
+Imports ArcMapHost
+Imports ESRI.ArcGIS.ArcMapUI
+Imports ESRI.ArcGIS.Geodatabase
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Opens the example map through the ArcMap stand-in's host, as ArcMap does, and reads and sets its features.</summary>
+Public Module Arc
+    Public Doc As MapDocument
+
+    Public Sub Open()
+        Dim here = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
+        Dim map = Path.Combine(Path.GetTempPath(), "talriria-test-map.json")
+        File.Copy(Path.Combine(here, "orange.json"), map, True)
+        Doc = Host.Open(map, GetType(TalriRia.CalcFullAddress).Assembly)
+        Dialogs.Start()
+    End Sub
+
+    Public Function Feature(layer As String, oid As Integer) As Feature
+        Return DirectCast(Doc.Layer(layer).FeatureClass, FeatureClass).Features(oid - 1)
+    End Function
+
+    Public Function Value(layer As String, oid As Integer, field As String) As Object
+        Dim f = Feature(layer, oid)
+        Return f.Value(f.Fields.FindField(field))
+    End Function
+
+    Public Sub SetValue(layer As String, oid As Integer, field As String, v As Object)
+        Dim f = Feature(layer, oid)
+        f.Value(f.Fields.FindField(field)) = v
+    End Sub
+
+    ''' <summary>Selects exactly these features of the layer.</summary>
+    Public Sub SelectOnly(layer As String, ParamArray oids As Integer())
+        For Each f In DirectCast(Doc.Layer(layer).FeatureClass, FeatureClass).Features
+            f.Selected = oids.Contains(f.OID)
+        Next
+    End Sub
+
+    ''' <summary>Clicks a command as the host does and returns what the host printed.</summary>
+    Public Function Click(name As String, ParamArray args As String()) As String
+        Dim out As New StringWriter()
+        Dim original = Console.Out
+        Console.SetOut(out)
+        Try
+            Host.Click(name, args)
+        Finally
+            Console.SetOut(original)
+        End Try
+        Return out.ToString()
+    End Function
+End Module
+
+''' <summary>Answers the dialogs the program opens, in order, as a user would, and keeps the text of each one.</summary>
+Public Module Dialogs
+    Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly answers As New Queue(Of Action(Of Form))
+    Private ReadOnly handled As New HashSet(Of Form)
+    Private timer As Timer
+
+    Public Sub Start()
+        Seen.Clear()
+        answers.Clear()
+        ' A timer ticks on the thread that made it, inside the modal loops the test's own calls run.
+        If timer IsNot Nothing Then timer.Dispose()
+        timer = New Timer() With {.Interval = 50}
+        AddHandler timer.Tick, AddressOf Tick
+        timer.Start()
+    End Sub
+
+    Public Sub Answer(ParamArray handlers As Action(Of Form)())
+        For Each h In handlers
+            answers.Enqueue(h)
+        Next
+    End Sub
+
+    ''' <summary>Presses the button with this text.</summary>
+    Public Function Press(text As String) As Action(Of Form)
+        Return Sub(f) Control(Of Button)(f, Function(b) b.Text.Replace("&", "") = text).PerformClick()
+    End Function
+
+    Public Function Control(Of T As Windows.Forms.Control)(parent As Windows.Forms.Control, Optional test As Func(Of T, Boolean) = Nothing) As T
+        For Each c As Windows.Forms.Control In parent.Controls
+            Dim found = TryCast(c, T)
+            If found IsNot Nothing AndAlso (test Is Nothing OrElse test(found)) Then Return found
+            found = Control(Of T)(c, test)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            If handled.Contains(f) OrElse Not f.Visible OrElse Not f.Modal Then Continue For
+            handled.Add(f)
+            Dim field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Seen.Add(If(field Is Nothing, f.Text, CStr(field.GetValue(f))))
+            If answers.Count > 0 Then answers.Dequeue()(f) Else f.Close()
+        Next
+    End Sub
+End Module
