@@ -54,7 +54,7 @@ Public Module Arc
 End Module
 
 ''' <summary>Answers the dialogs the program opens, in order, as a user would, and keeps the text of each one.</summary>
-Public Module Dialogs
+Partial Public Module Dialogs
     Public ReadOnly Seen As New List(Of String)
     Private ReadOnly answers As New Queue(Of Action(Of Form))
     Private ReadOnly handled As New HashSet(Of Form)
@@ -100,4 +100,15 @@ Public Module Dialogs
             If answers.Count > 0 Then answers.Dequeue()(f) Else f.Close()
         Next
     End Sub
+End Module
+
+Partial Public Module Dialogs
+    ''' <summary>Picks the list item with this text in the form's list box.</summary>
+    Public Sub Pick(f As Form, text As String)
+        Control(Of ListBox)(f).SelectedItem = text
+    End Sub
+
+    Public Function Items(f As Form) As String()
+        Return Control(Of ListBox)(f).Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+    End Function
 End Module
