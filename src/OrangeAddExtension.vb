@@ -24,6 +24,9 @@ Public Class OrangeAddExtension
         ' TryCast leaves the field as Nothing when the editor lacks this interface, and the
         ' Events2 to Events4 properties all cast from this same object.
         m_editorEvent = TryCast(My.ArcMap.Editor, IEditEvents_Event)
+        AddHandler m_editorEvent.OnCreateFeature, AddressOf Events_OnCreateFeature
+        AddHandler m_editorEvent.OnChangeFeature, AddressOf Events_OnChangeFeature
+        AddHandler m_editorEvent.OnCurrentTaskChanged, AddressOf OnCurrentTaskChangedEvent
     End Sub
     ' handler for the OnCreateFeature event
 
@@ -90,6 +93,7 @@ Public Class OrangeAddExtension
                     Dim stIdIndx As Integer = obj.Fields.FindField("StreetID")
 
                     obj.Value(createdIndx) = currentDate
+                    obj.Value(stIdIndx) = CodingTools.GetNextStreetID
 
                 End If
 
