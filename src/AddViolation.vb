@@ -55,7 +55,7 @@ Public Class AddViolation
                 ' the handler below.
                 newViolation.LocalID = CInt(addressFeature.Value(LOCALIDFIELDIndex))
                 newViolation.Site_Address = utils.getValueAsString(addressFeature, "Add_St")
-                newViolation.AddJuris = utils.getValueAsString(addressFeature, "ADD_JURIS")
+                newViolation.AddJuris = utils.getValueAsString(addressFeature, "AddJuris")
                 ' Parcel details come from the address point's location, not from any parcel
                 ' selection.
                 newViolation.ParcelInformation = utils.GetParcelInfo(selectedAddressPoint)

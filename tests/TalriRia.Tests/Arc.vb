@@ -41,11 +41,16 @@ Public Module Arc
 
     ''' <summary>Clicks a command as the host does and returns what the host printed.</summary>
     Public Function Click(name As String, ParamArray args As String()) As String
+        Return Capture(Sub() Host.Click(name, args))
+    End Function
+
+    ''' <summary>Runs the action and returns what the host printed meanwhile.</summary>
+    Public Function Capture(action As Action) As String
         Dim out As New StringWriter()
         Dim original = Console.Out
         Console.SetOut(out)
         Try
-            Host.Click(name, args)
+            action()
         Finally
             Console.SetOut(original)
         End Try
@@ -97,7 +102,9 @@ Partial Public Module Dialogs
             handled.Add(f)
             Dim field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Seen.Add(If(field Is Nothing, f.Text, CStr(field.GetValue(f))))
-            If answers.Count > 0 Then answers.Dequeue()(f) Else f.Close()
+            ' Answered from the form's own queue, so a dialog that the answer opens is answered in turn.
+            Dim answer As Action(Of Form) = If(answers.Count > 0, answers.Dequeue(), Sub(d) d.Close())
+            f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
         Next
     End Sub
 End Module
