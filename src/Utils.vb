@@ -228,7 +228,7 @@ Public Class utils
         Dim cur As IFeatureCursor = fc.Search(filter, True)
         Dim f As IFeature = cur.NextFeature()
         If f Is Nothing = False Then
-            outpi = GetParcelInfo(f)
+            outpi = GetParcelInfo(CType(f.ShapeCopy, IPoint))
         End If
         If f IsNot Nothing Then
             Runtime.InteropServices.Marshal.ReleaseComObject(f)

@@ -54,6 +54,7 @@ Public Module Arc
         Finally
             Console.SetOut(original)
         End Try
+        If Dialogs.Failure IsNot Nothing Then Throw New Exception("A dialog's answer failed", Dialogs.Failure)
         Return out.ToString()
     End Function
 End Module
@@ -61,6 +62,8 @@ End Module
 ''' <summary>Answers the dialogs the program opens, in order, as a user would, and keeps the text of each one.</summary>
 Partial Public Module Dialogs
     Public ReadOnly Seen As New List(Of String)
+    ''' <summary>The first error an answer met; the command that opened the dialog then fails with it.</summary>
+    Public Failure As Exception
     Private ReadOnly answers As New Queue(Of Action(Of Form))
     Private ReadOnly handled As New HashSet(Of Form)
     Private timer As Timer
@@ -68,6 +71,7 @@ Partial Public Module Dialogs
     Public Sub Start()
         Seen.Clear()
         answers.Clear()
+        Failure = Nothing
         ' A timer ticks on the thread that made it, inside the modal loops the test's own calls run.
         If timer IsNot Nothing Then timer.Dispose()
         timer = New Timer() With {.Interval = 50}
@@ -104,7 +108,14 @@ Partial Public Module Dialogs
             Seen.Add(If(field Is Nothing, f.Text, CStr(field.GetValue(f))))
             ' Answered from the form's own queue, so a dialog that the answer opens is answered in turn.
             Dim answer As Action(Of Form) = If(answers.Count > 0, answers.Dequeue(), Sub(d) d.Close())
-            f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
+            f.BeginInvoke(New MethodInvoker(Sub()
+                                                Try
+                                                    answer(f)
+                                                Catch ex As Exception
+                                                    Failure = If(Failure, ex)
+                                                    f.Close()
+                                                End Try
+                                            End Sub))
         Next
     End Sub
 End Module

@@ -183,4 +183,70 @@ Public Class NonComplianceTests
             form.Close()
         End Try
     End Sub
+    ''' <summary>Opens the case form as a user does: a double-click on the record's row in the search form.</summary>
+    Private Sub OpenCase(id As Integer, answer As Action(Of Form))
+        Dialogs.Answer(answer)
+        Click("SearchViolationsCommand")
+        Dim search = Application.OpenForms.OfType(Of FindNonComplianceAddressForm)().Single()
+        Try
+            search.txtProject.Text = project
+            RowHeader(search.dgViolations, Row(search.dgViolations, id), "OnRowHeaderMouseDoubleClick")
+        Finally
+            search.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheCaseFormAddsAnActionWithItsLetterAndSavesEdits()
+        Dim id = NewCase("9870001234", "SMITH, JOHN", Now.AddDays(-3), localId:=1)
+        Dim before = 0, after = 0, daysLeft As String = Nothing
+        OpenCase(id, Sub(f)
+                         Dim form = DirectCast(f, NonComplianceForm)
+                         Assert.Equal("9870001234", form.ViolationRecordControl1.txtPin.Text)
+                         Assert.Equal("First Letter", form.ViolationRecordControl1.txtLastActionTaken.Text)
+                         before = form.pnlActions.Controls.Count
+                         Dialogs.Answer(Sub(a)
+                                            Dim actions = DirectCast(a, NonComplianceActionForm)
+                                            actions.dgAction.Rows(0).Selected = True
+                                            actions.txtComments.Text = "still no number"
+                                            Press("Save")(a)
+                                        End Sub)
+                         Press("Add Action")(f)
+                         after = form.pnlActions.Controls.Count
+                         daysLeft = DirectCast(form.pnlActions.Controls(0), ViolationActionControl).lblStatus.Text
+                         form.ViolationRecordControl1.txtPhone1.Text = "919-555-0100"
+                         form.ViolationRecordControl1.chkDanger.Checked = True
+                         Press("Save")(f)
+                         Assert.False(form.ViolationRecordControl1.picDifferentOwner.Visible)
+                         Press("Dismiss")(f)
+                     End Sub)
+        Assert.Equal((0, 1, "13"), (before, after, daysLeft))
+        Dim saved = Records("VIOLATIONID = " & id).Rows(0)
+        Assert.Equal({"Second Letter", "919-555-0100", "True"}, {"STATUS", "PHONE1", "DANGER_FLAG"}.Select(Function(c) saved(c).ToString()))
+        Assert.Contains("RE: Address at , parcel 9870001234", LetterText(id, "SecondNotice.docx"))
+    End Sub
+
+    <Fact>
+    Public Sub TheCaseFormWarnsOfANewOwnerAndTransfersTheCase()
+        Dim id = NewCase("9870001234", "SMITH, JOHN", Now, localId:=1)
+        SetValue("PARCELVIEW", 1, "OWNER1_LAST", "TAYLOR")
+        SetValue("PARCELVIEW", 1, "OWNER1_FIRST", "SAM")
+        Dim warned = False
+        OpenCase(id, Sub(f)
+                         Dim form = DirectCast(f, NonComplianceForm)
+                         warned = form.ViolationRecordControl1.picDifferentOwner.Visible AndAlso Not form.ViolationRecordControl1.picDifferentPIN.Visible
+                         Dim reply = Function(text As String) Sub(box As Form)
+                                                                  Control(Of TextBox)(box).Text = text
+                                                                  Press("OK")(box)
+                                                              End Sub
+                         Dialogs.Answer(reply("sold"), reply("new owner called"))
+                         Press("Transfer")(f)
+                         Press("Dismiss")(f)
+                     End Sub)
+        Assert.True(warned)
+        Dim transferred = Records("PARENT_VIOLATION_ID = " & id).Rows.Cast(Of DataRow)().Single()
+        Assert.Equal({"TAYLOR, SAM", "9870001234", "1", project}, {"OWNER1", "PIN", "LOCALID", "PROJECT"}.Select(Function(c) transferred(c).ToString()))
+        Dim actions = New NCDataAccess().GetViolationRecord(id).Tables(1).Rows.Cast(Of DataRow)()
+        Assert.Equal({"Transfer: sold", "Comment: new owner called"}, actions.Select(Function(a) a("ACTION_NAME").ToString() & ": " & a("COMMENTS").ToString()))
+    End Sub
 End Class
