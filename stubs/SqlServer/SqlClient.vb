@@ -127,8 +127,8 @@ Namespace Global.System.Data.SqlClient
         End Sub
 
         ''' <summary>
-        ''' A procedure is called as a function with its input parameters by name; otherwise [name] quoting and
-        ''' @@IDENTITY become PostgreSQL's.
+        ''' A procedure is called as a function with its input parameters by name; otherwise [name] quoting,
+        ''' @@IDENTITY and the place of nulls in a sort become PostgreSQL's.
         ''' </summary>
         Friend Function ToNpgsql() As NpgsqlCommand
             Dim text As String
@@ -138,6 +138,8 @@ Namespace Global.System.Data.SqlClient
                     String.Join(", ", inputs.Select(Function(p) p.ParameterName.TrimStart("@"c) & " => " & p.ParameterName)))
             Else
                 text = Regex.Replace(CommandText, "\[(\w+)\]", "$1").Replace("@@IDENTITY", "lastval()")
+                ' SQL Server sorts nulls as the lowest values.
+                text = Regex.Replace(Regex.Replace(text, "\bDESC\b", "DESC NULLS LAST", RegexOptions.IgnoreCase), "\bASC\b", "ASC NULLS FIRST", RegexOptions.IgnoreCase)
             End If
             Dim command As New NpgsqlCommand(text, Connection.Npgsql)
             For Each p In inputs
