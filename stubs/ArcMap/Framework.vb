@@ -395,22 +395,27 @@ Namespace ESRI.ArcGIS.Editor
         Inherits IEditor
     End Interface
 
+    Public Class EditTask
+        Implements IEditTask
+        Public ReadOnly Property Name As String = "Create New Feature" Implements IEditTask.Name
+    End Class
+
     ''' <summary>The editor extension: an edit session, its operations, its current task and its events.</summary>
     Public Class EditorClass
-        Implements IEditor2, IEditEvents_Event, IEditEvents2_Event, IEditEvents3_Event, IEditEvents4_Event, esriSystem.IExtension, IEditTask
+        Implements IEditor2, IEditEvents_Event, IEditEvents2_Event, IEditEvents3_Event, IEditEvents4_Event, esriSystem.IExtension
         Public Shared Property Current As New EditorClass()
         Public Property Editing As Boolean
-        Public Property InOperation As Boolean
+        Private ReadOnly createTask As New EditTask()
 
         Public Event OnCreateFeature As IEditEvents_OnCreateFeatureEventHandler Implements IEditEvents_Event.OnCreateFeature
         Public Event OnChangeFeature As IEditEvents_OnChangeFeatureEventHandler Implements IEditEvents_Event.OnChangeFeature
         Public Event OnCurrentTaskChanged As IEditEvents_OnCurrentTaskChangedEventHandler Implements IEditEvents_Event.OnCurrentTaskChanged
 
-        Public ReadOnly Property Name As String = "Create New Feature" Implements esriSystem.IExtension.Name, IEditTask.Name
+        Public ReadOnly Property Name As String = "Editor" Implements esriSystem.IExtension.Name
 
         Public ReadOnly Property CurrentTask As IEditTask Implements IEditor.CurrentTask
             Get
-                Return If(Editing, Me, Nothing)
+                Return If(Editing, createTask, Nothing)
             End Get
         End Property
 
@@ -421,11 +426,9 @@ Namespace ESRI.ArcGIS.Editor
 
         Public Sub StartOperation() Implements IEditor.StartOperation
             If Not Editing Then Throw New InvalidOperationException("Not editing")
-            InOperation = True
         End Sub
 
         Public Sub StopOperation(menuText As String) Implements IEditor.StopOperation
-            InOperation = False
         End Sub
 
         Public Sub RaiseCreate(obj As IObject)
