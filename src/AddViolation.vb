@@ -11,6 +11,7 @@ Public Class AddViolation
     Inherits Button
 
     Protected Overloads Overrides Sub OnClick()
+        Dim featureCursor As IFeatureCursor = Nothing
         Try
 
             Dim parcelLayer As IFeatureLayer = Nothing
@@ -19,7 +20,6 @@ Public Class AddViolation
             Dim addressFeatureClass As IFeatureClass = AddressLayer.FeatureClass
             Dim fSelection As IFeatureSelection = AddressLayer
             Dim selSet As ISelectionSet = fSelection.SelectionSet
-            Dim featureCursor As IFeatureCursor = Nothing
 
             ' Address points take precedence: only exactly one selected point uses this branch's
             ' alternative, so zero or several fall back to the parcel layer.
@@ -43,6 +43,7 @@ Public Class AddViolation
                 newViolation.ParcelInformation = utils.GetParcelInfo(sourceTaxFeature)
                 Dim openNewNonComplianceForm As New NewNonComplianceForm(newViolation)
                 openNewNonComplianceForm.ShowDialog()
+                openNewNonComplianceForm.Dispose()
                 Marshal.ReleaseComObject(sourceTaxFeature)
             Else
                 Dim LOCALIDFIELDIndex As Integer = addressFeatureClass.Fields.FindField("LocalID")
@@ -62,13 +63,15 @@ Public Class AddViolation
 
                 Dim openNewNonComplianceForm As New NewNonComplianceForm(newViolation)
                 openNewNonComplianceForm.ShowDialog()
+                openNewNonComplianceForm.Dispose()
                 Marshal.ReleaseComObject(addressFeature)
 
             End If
-            ' The cursor is released only after the modal form closes.
-            Marshal.ReleaseComObject(featureCursor)
         Catch ex As Exception
             utils.ShowCommonError(ex)
+        Finally
+            ' The cursor is released only after the modal form closes or an error is shown.
+            If featureCursor IsNot Nothing Then Marshal.ReleaseComObject(featureCursor)
         End Try
 
 

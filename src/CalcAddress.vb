@@ -238,6 +238,8 @@ Public Class CalcAddress
             rangeDist = 5.28
         ElseIf numAddress = 20 Then
             rangeDist = 20
+        Else
+            rangeDist = numAddress
         End If
 
         'Mark address location and set its value
@@ -285,14 +287,15 @@ Public Class CalcAddress
         ' The second cursor is still before its only feature, so this returns the selected point.
         pAddressPoint = addFCursor.NextFeature
 
-        ' The write is one editor operation. An error is shown, and the tool still switches back
-        ' to the edit tool afterwards.
+        ' The write is one editor operation. An error aborts it and is shown, and the tool still
+        ' switches back to the edit tool afterwards.
         Try
             pEditor.StartOperation()
             pAddressPoint.Value(hNumIdx) = addressNumber
             pAddressPoint.Store()
             pEditor.StopOperation("Done!")
         Catch ex As Exception
+            pEditor.AbortOperation()
             MsgBox(ex.Message)
         End Try
 

@@ -19,13 +19,13 @@ Public Class CalcFullAddress
 
         'Grab the points we've selected only
         Dim selPointsLayer As ESRI.ArcGIS.Carto.IFeatureSelection = addrLayer
-        ' Search with recycling True reuses one feature object per row, so each point is edited
-        ' and stored before moving to the next.
+        ' Search with recycling False gives each point its own feature object, as editing and
+        ' storing it needs.
         Dim selPointsFeatureSet As ESRI.ArcGIS.Geodatabase.ISelectionSet2 = selPointsLayer.SelectionSet
         Dim filterPointFCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
 
         'Search for the selected points
-        selPointsFeatureSet.Search(Nothing, True, filterPointFCursor)
+        selPointsFeatureSet.Search(Nothing, False, filterPointFCursor)
 
         'Start edit operation
         Dim edoMySketch As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
@@ -56,7 +56,7 @@ Public Class CalcFullAddress
 
 
         ' Each point gets its own edit operation and error handler, so a failure on one point is
-        ' reported and the rest are still processed.
+        ' reported, its operation aborted, and the rest are still processed.
         Dim addressPoint As ESRI.ArcGIS.Geodatabase.IFeature = filterPointFCursor.NextFeature
         While Not addressPoint Is Nothing
             Try
@@ -160,10 +160,12 @@ Public Class CalcFullAddress
                 edoMySketch.StopOperation("")
 
             Catch ex As Exception
+                edoMySketch.AbortOperation()
                 MsgBox(ex.Message)
             End Try
             addressPoint = filterPointFCursor.NextFeature
         End While
+        Runtime.InteropServices.Marshal.ReleaseComObject(filterPointFCursor)
 
     End Sub
 

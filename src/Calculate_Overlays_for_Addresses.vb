@@ -23,7 +23,7 @@ Public Class Calculate_Overlays_for_Addresses
         Dim filterAddressFCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
 
         'Search for the selected AddressPoints
-        selAddressPointsFeatureSet.Search(Nothing, True, filterAddressFCursor)
+        selAddressPointsFeatureSet.Search(Nothing, False, filterAddressFCursor)
 
         'Start edit operation
         Dim edoMySketch As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
@@ -48,8 +48,8 @@ Public Class Calculate_Overlays_for_Addresses
         Dim idxTJ As Integer = addrPointFc.Fields.FindField("TaxJuris")
         Dim idxFD As Integer = addrPointFc.Fields.FindField("FireDist")
 
-        ' One handler wraps the whole loop, so the first error stops the run. Points stored before
-        ' it keep their new values.
+        ' One handler wraps the whole loop, so the first error stops the run and aborts the open
+        ' operation. Points stored before it keep their new values.
         Try
 
             'Walk through the features in the selection set
@@ -87,8 +87,10 @@ Public Class Calculate_Overlays_for_Addresses
             End While
 
         Catch ex As Exception
+            edoMySketch.AbortOperation()
             MsgBox(ex.Message)
         End Try
+        Runtime.InteropServices.Marshal.ReleaseComObject(filterAddressFCursor)
 
     End Sub
 

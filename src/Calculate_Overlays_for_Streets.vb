@@ -23,7 +23,7 @@ Public Class Calculate_Overlays_for_Streets
         Dim filterStreetFCursor As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
 
         'Search for the selected streets
-        selStreetsFeatureSet.Search(Nothing, True, filterStreetFCursor)
+        selStreetsFeatureSet.Search(Nothing, False, filterStreetFCursor)
 
         'Track our current street feature
         Dim streetFeature As ESRI.ArcGIS.Geodatabase.IFeature
@@ -101,16 +101,21 @@ Public Class Calculate_Overlays_for_Streets
 
             'Fill the street line with attributes
             edoMySketch.StartOperation()
+            Try
+                streetFeature.Value(idxRightZipID) = leftZip
+                streetFeature.Value(idxLeftZipID) = rightZip
+                streetFeature.Value(idxLeftMailCityID) = rightMailCity
+                streetFeature.Value(idxRightMailCityID) = leftMailCity
+                streetFeature.Value(idxAddJurisLID) = rightAddJuris
+                streetFeature.Value(idxAddJurisRID) = leftAddJuris
 
-            streetFeature.Value(idxRightZipID) = leftZip
-            streetFeature.Value(idxLeftZipID) = rightZip
-            streetFeature.Value(idxLeftMailCityID) = rightMailCity
-            streetFeature.Value(idxRightMailCityID) = leftMailCity
-            streetFeature.Value(idxAddJurisLID) = rightAddJuris
-            streetFeature.Value(idxAddJurisRID) = leftAddJuris
-
-            'Commit to database
-            streetFeature.Store()
+                'Commit to database
+                streetFeature.Store()
+            Catch
+                edoMySketch.AbortOperation()
+                Runtime.InteropServices.Marshal.ReleaseComObject(filterStreetFCursor)
+                Throw
+            End Try
 
             'Stop edit operation
             edoMySketch.StopOperation("")
@@ -124,8 +129,8 @@ Public Class Calculate_Overlays_for_Streets
             rgbColor.Green = 135
             rgbColor.Blue = 43
 
-            ' Only flashing is guarded here. An error while writing attributes is not caught in
-            ' this method, and streets processed before it are already stored.
+            ' Only flashing is reported here. An error while writing attributes aborts that street's
+            ' operation and leaves this method; streets processed before it are already stored.
             Try
                 'Left point
                 FlashGeometry(mainGeom1, rgbColor, screenDisplay, 500)
@@ -137,6 +142,7 @@ Public Class Calculate_Overlays_for_Streets
 
             streetFeature = filterStreetFCursor.NextFeature
         End While
+        Runtime.InteropServices.Marshal.ReleaseComObject(filterStreetFCursor)
 
     End Sub
 

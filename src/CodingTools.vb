@@ -86,10 +86,10 @@ Module CodingTools
         pStdTableColl = pMxDoc.FocusMap
         For i = 0 To pStdTableColl.StandaloneTableCount - 1
             pStdTable = pStdTableColl.StandaloneTable(i)
-            ' Right compares the last 12 characters, so a qualified name such as
-            ' DB.OWNER.MasterPlaces still matches. The comparison is case-sensitive, and the first
-            ' matching table wins.
-            If (Right(pStdTable.Name, 12) = "MasterPlaces") Then
+            ' Right compares the last characters, as many as tableName has, so a qualified name
+            ' such as DB.OWNER.MasterPlaces still matches. The comparison is case-sensitive, and
+            ' the first matching table wins.
+            If (Right(pStdTable.Name, Len(tableName)) = tableName) Then
                 pTable = pStdTable
                 GoTo FoundTable
             End If
@@ -100,7 +100,7 @@ Module CodingTools
         pTable = Nothing
         'if we get here, we didn't find the table
         If pTable Is Nothing Then
-            MsgBox("Cannot find <MasterPlaces> table.  Please load into ArcMap and try again!", MsgBoxStyle.Exclamation)
+            MsgBox("Cannot find <" & tableName & "> table.  Please load into ArcMap and try again!", MsgBoxStyle.Exclamation)
         End If
         Exit Function
 
@@ -234,6 +234,7 @@ FoundTable:
         pFcursor = pFeatureclass.Search(pSpatialFilter, False)
         Dim pFeature As IFeature
         pFeature = pFcursor.NextFeature
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFcursor)
         'if we get here, we found a zipcode polygon
         If pFeature Is Nothing Then
             ' No polygon under the point leaves the result as "".
@@ -305,6 +306,7 @@ FoundTable:
         pFcursor = pFeatureclass.Search(pSpatialFilter, False)
         Dim pFeature As IFeature
         pFeature = pFcursor.NextFeature
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFcursor)
         'if we get here, we found a juris polygon
         If pFeature Is Nothing Then
             Exit Function
@@ -341,6 +343,7 @@ FoundTable:
         pFcursor = pFeatureclass.Search(pSpatialFilter, False)
         Dim pFeature As IFeature
         pFeature = pFcursor.NextFeature
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFcursor)
         'if we get here, we found a parcel polygon
         If pFeature Is Nothing Then
             Exit Function
@@ -377,6 +380,7 @@ FoundTable:
         pFcursor = pFeatureclass.Search(pSpatialFilter, False)
         Dim pFeature As IFeature
         pFeature = pFcursor.NextFeature
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFcursor)
         'if we get here, we found a parcel polygon
         If pFeature Is Nothing Then
             Exit Function
@@ -414,6 +418,7 @@ FoundTable:
         pFcursor = pFeatureclass.Search(pSpatialFilter, False)
         Dim pFeature As IFeature
         pFeature = pFcursor.NextFeature
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFcursor)
         'if we get here, we found a rate code polygon
         If pFeature Is Nothing Then
             Exit Function
@@ -449,6 +454,7 @@ FoundTable:
         pFcursor = pFeatureclass.Search(pSpatialFilter, False)
         Dim pFeature As IFeature
         pFeature = pFcursor.NextFeature
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFcursor)
         'if we get here, we found a FireDist polygon
         If pFeature Is Nothing Then
             Exit Function

@@ -14,7 +14,7 @@ Public Class DocWriter
     Public Sub WriteLetter(letterName As String, v As Violation)
         'Check for file existance
 
-        Dim newfilename As String = String.Format("{5}_{0}_{1}_{2}_{3}_{4}", v.ViolationID, letterName, Now.Year, Now.Month, Now.Day, v.ParcelInformation.PIN)
+        Dim newfilename As String = String.Format("{5}_{0}_{1}_{2}_{3}_{4}", v.ViolationID, letterName, Now.Year, Now.Month, Now.Day, If(v.ParcelInformation Is Nothing, "", v.ParcelInformation.PIN))
         Dim originalPath As String = Path.Combine(My.Settings.NonComplianceTemplateFolder, letterName)
         Dim newPath As String = Path.Combine(My.Settings.NonComplianceLettersOutputFolder, (newfilename + ".docx"))
         If Not File.Exists(originalPath) Then
@@ -30,8 +30,8 @@ Public Class DocWriter
         Using (doc)
 
             Dim docText As String = Nothing
-            ' Replacement works on the raw document XML. A placeholder that Word split across
-            ' formatting runs will not match.
+            ' Replacement works on the raw document XML, so the values are escaped as XML text. A
+            ' placeholder that Word split across formatting runs will not match.
             Using sr As New StreamReader(doc.MainDocumentPart.GetStream)
                 docText = sr.ReadToEnd()
             End Using
@@ -41,22 +41,22 @@ Public Class DocWriter
             ' Without parcel information, every header line keeps Header's default value.
             Dim header As Header = getHeader(v)
             regexText = New Regex("HEADER_LINE1")
-            docText = regexText.Replace(docText, header.Line1)
+            docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.Line1))
             regexText = New Regex("HEADER_LINE2")
-            docText = regexText.Replace(docText, header.Line2)
+            docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.Line2))
             regexText = New Regex("HEADER_LINE3")
-            docText = regexText.Replace(docText, header.Line3)
+            docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.Line3))
             regexText = New Regex("HEADER_LINE4")
-            docText = regexText.Replace(docText, header.Line4)
+            docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.Line4))
             regexText = New Regex("HEADER_LINE5")
-            docText = regexText.Replace(docText, header.line5)
+            docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.line5))
             regexText = New Regex("INSERT_PIN")
             If regexText.IsMatch(docText) Then
-                docText = regexText.Replace(docText, v.ParcelInformation.PIN)
+                docText = regexText.Replace(docText, Security.SecurityElement.Escape(If(v.ParcelInformation Is Nothing, "", v.ParcelInformation.PIN)))
             End If
             regexText = New Regex("INSERT_SITE_ADDRESS")
             If regexText.IsMatch(docText) Then
-                docText = regexText.Replace(docText, v.Site_Address)
+                docText = regexText.Replace(docText, Security.SecurityElement.Escape(v.Site_Address))
 
             End If
             ' FileMode.Create empties the part before the new text is written.

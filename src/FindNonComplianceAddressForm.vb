@@ -124,7 +124,7 @@ Public Class FindNonComplianceAddressForm
     Private Sub btnClear_Click(sender As System.Object, e As System.EventArgs) Handles btnClear.Click
         Try
             ' Me.Controls holds only direct children, so cboDueDate and the radio buttons inside
-            ' gpDueDate are not reset by this loop.
+            ' gpDueDate are not reset by this loop; the due date is cleared after it.
             For Each ctl In Me.Controls
                 If TypeOf ctl Is TextBox Then
                     Dim txt As TextBox = ctl
@@ -139,6 +139,7 @@ Public Class FindNonComplianceAddressForm
             Next
             Me.DateTimePicker1.Value = defaultDate
             Me.cboStatus.SelectedItem = ""
+            Me.cboDueDate.SelectedItem = ""
             ' The grid is emptied last, so results from the searches raised above are dropped.
             Me.dgViolations.DataSource = Nothing
 
@@ -332,15 +333,14 @@ Public Class FindNonComplianceAddressForm
     End Sub
 
     ''' <summary>
-    ''' This expects DataSource to be a DataTable with a DANGER_FLAG column. After Clear the source
-    ''' is Nothing, and no rows are painted.
+    ''' This expects each row to be bound to a record with a DANGER_FLAG column, whatever the sort
+    ''' order. After Clear the source is Nothing, and no rows are painted.
     ''' </summary>
     Private Sub dgViolations_RowPrePaint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowPrePaintEventArgs) Handles dgViolations.RowPrePaint
         Dim dataGridView1 As DataGridView = DirectCast(sender, DataGridView)
-        Dim objectDataTable As DataTable = CType(dataGridView1.DataSource, DataTable)
 
-        Dim dataRow As DataRow = objectDataTable.Rows(e.RowIndex)
-        If dataRow("DANGER_FLAG") = True Then
+        Dim dataRow As DataRowView = TryCast(dataGridView1.Rows(e.RowIndex).DataBoundItem, DataRowView)
+        If dataRow IsNot Nothing AndAlso dataRow("DANGER_FLAG") = True Then
             Dim rowStyle As DataGridViewCellStyle = New DataGridViewCellStyle
             rowStyle.ForeColor = Color.Red
             dataGridView1.Rows(e.RowIndex).DefaultCellStyle = rowStyle

@@ -54,6 +54,7 @@ Public Class GetStreetSegmentIDs
         streetName = Trim(pCandedateFeature.Value(originalStreetName) & "")
         streetType = Trim(pCandedateFeature.Value(originalStreetType) & "")
         suffix = Trim(pCandedateFeature.Value(originalSuffix) & "")
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
 
         '*****Now change selection to Addresses.
         Dim addressLayer As IFeatureLayer = CodingTools.FindLayer(map, "Addresses")
@@ -70,10 +71,11 @@ Public Class GetStreetSegmentIDs
         Dim updatedSuffix As Integer = addressesFC.Fields.FindField("DirSuffix")
         '***Needed to turn all into a cursor collection.
         Dim pAddressFCursor As IFeatureCursor = Nothing
-        addSelSet.Search(Nothing, True, pAddressFCursor)
+        addSelSet.Search(Nothing, False, pAddressFCursor)
 
         ' With no addresses selected, the tool exits before any edit operation starts.
         If addSelSet.Count = 0 Then
+            Runtime.InteropServices.Marshal.ReleaseComObject(pAddressFCursor)
             MsgBox("You must select at least one address point to use this tool!")
             Exit Sub
         End If
@@ -85,16 +87,22 @@ Public Class GetStreetSegmentIDs
         Do Until pAddressFeature Is Nothing
             ' Each address gets its own edit operation, so one undo reverts one address.
             editor.StartOperation()
-            pAddressFeature.Value(updatedStreetID) = streetID
-            pAddressFeature.Value(updatedSegmentID) = segmentID
-            pAddressFeature.Value(updatedPrefix) = preFix
-            pAddressFeature.Value(updatedName) = streetName
-            pAddressFeature.Value(updatedType) = streetType
-            pAddressFeature.Value(updatedSuffix) = suffix
-            pAddressFeature.Store()
+            Try
+                pAddressFeature.Value(updatedStreetID) = streetID
+                pAddressFeature.Value(updatedSegmentID) = segmentID
+                pAddressFeature.Value(updatedPrefix) = preFix
+                pAddressFeature.Value(updatedName) = streetName
+                pAddressFeature.Value(updatedType) = streetType
+                pAddressFeature.Value(updatedSuffix) = suffix
+                pAddressFeature.Store()
+            Catch
+                editor.AbortOperation()
+                Throw
+            End Try
             editor.StopOperation("")
             pAddressFeature = pAddressFCursor.NextFeature
         Loop
+        Runtime.InteropServices.Marshal.ReleaseComObject(pAddressFCursor)
 
     End Sub
 

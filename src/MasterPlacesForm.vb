@@ -22,8 +22,8 @@ Public Class MasterPlacesForm
     ''' address point.
     ''' </summary>
     Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
-        ' When no row matches or the query fails, this keeps its default of 0 and 0 is written;
-        ' when several rows match, the last one read wins.
+        ' When no row matches, this keeps its default of 0 and 0 is written; when several rows
+        ' match, the last one read wins. A failed query is shown and nothing is written.
         Dim newPlaceID As Long
         Try
             Dim output As String = ""
@@ -59,6 +59,7 @@ Public Class MasterPlacesForm
 
         Catch ex As Exception
             utils.ShowCommonError(ex)
+            Exit Sub
         End Try
         Dim copyMxDoc As IMxDocument = CodingTools.m_App.Document
         Dim copyLayer As IFeatureLayer
@@ -80,21 +81,27 @@ Public Class MasterPlacesForm
         pCopyFSelect = copyLayer
         pOrigSSet = pCopyFSelect.SelectionSet
         pCopyFCursor = Nothing
-        pOrigSSet.Search(Nothing, True, pCopyFCursor)
+        pOrigSSet.Search(Nothing, False, pCopyFCursor)
         pOrigFeature = pCopyFCursor.NextFeature
 
         Do While Not pOrigFeature Is Nothing
             ' Each address gets its own edit operation, so one undo reverts one address.
             pEditor.StartOperation()
-            pOrigFeature.Value(placeIDfield) = newPlaceID
-            pOrigFeature.Value(placeNamefield) = CodingTools.MasterPlaceName
+            Try
+                pOrigFeature.Value(placeIDfield) = newPlaceID
+                pOrigFeature.Value(placeNamefield) = CodingTools.MasterPlaceName
 
-            pOrigFeature.Store()
+                pOrigFeature.Store()
+            Catch
+                pEditor.AbortOperation()
+                Throw
+            End Try
 
             pEditor.StopOperation("")
 
             pOrigFeature = pCopyFCursor.NextFeature
         Loop
+        Runtime.InteropServices.Marshal.ReleaseComObject(pCopyFCursor)
 
     End Sub
 

@@ -62,9 +62,10 @@ Public Class MasterStreetsForm
                 Dim dr As SqlDataReader = command.ExecuteReader()
 
 
-                ' If several rows match, the last row's values are kept. If none match, the shared
-                ' street values keep whatever they held before.
+                ' If several rows match, the last row's values are kept. If none match, nothing is
+                ' written.
                 While dr.Read()
+                    effectedRecords += 1
 
                     CodingTools.StreetPrefix = dr.Item(0).ToString()
                     CodingTools.StreetName = dr.Item(1).ToString()
@@ -76,10 +77,14 @@ Public Class MasterStreetsForm
 
                 vwUpdataConnection.Close()
             End Using
+            If effectedRecords = 0 Then
+                MsgBox("Cannot find <" & CodingTools.fullStreetName & "> in the master streets; nothing was written.")
+                Exit Sub
+            End If
         Catch ex As Exception
-            ' A failed lookup is only reported, and the write below still runs with the current
-            ' shared values.
+            ' A failed lookup is only reported, and nothing is written.
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         Try
             Dim pMap As IMap
@@ -100,7 +105,7 @@ Public Class MasterStreetsForm
             Dim updatedStreetID As Integer
 
             Dim pFeature As IFeature
-            pSset.Search(Nothing, True, pFeatureCursor)
+            pSset.Search(Nothing, False, pFeatureCursor)
             pFeature = pFeatureCursor.NextFeature 'setup to cycle through list of street segments
 
             ' Field indexes are read from the first selected segment. With nothing selected,
@@ -130,8 +135,10 @@ Public Class MasterStreetsForm
 
                 pFeature = pFeatureCursor.NextFeature
             Loop
+            Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
 
         Catch ioEx As Exception
+            pEditor.AbortOperation()
             MsgBox(ioEx.Message)
         End Try
     End Sub

@@ -148,6 +148,7 @@ Public Class NCDataAccess
             sqlComm.Parameters.Add(New SqlParameter("@USERNAME", SqlDbType.VarChar)).Value = System.Environment.UserName
 
             sqlComm.ExecuteNonQuery()
+            retVal = True
 
             sqlConn.Close()
         End Using

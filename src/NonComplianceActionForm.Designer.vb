@@ -47,6 +47,7 @@ Partial Class NonComplianceActionForm
         Me.dgAction.Location = New System.Drawing.Point(13, 34)
         Me.dgAction.Name = "dgAction"
         Me.dgAction.RowTemplate.Height = 24
+        Me.dgAction.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgAction.Size = New System.Drawing.Size(682, 291)
         Me.dgAction.TabIndex = 1
         '

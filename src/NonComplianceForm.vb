@@ -98,6 +98,7 @@ Public Class NonComplianceForm
             newViolation.Email = oldViolation.Email
             newViolation.Comments = oldViolation.Comments
             newViolation.ProjectIdentifier = oldViolation.ProjectIdentifier
+            newViolation.DateRecorded = Now
 
             Dim da As New NCDataAccess
             da.Transfer(oldViolation, newViolation, reason, comments)

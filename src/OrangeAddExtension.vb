@@ -42,7 +42,7 @@ Public Class OrangeAddExtension
 
                     ' Rebuilding the date from month, day and year keeps only the calendar day, so
                     ' the stored value has no time of day.
-                    Dim currentDate As Date = CDate(currentMonth & "/" & currentDay & "/" & currentYear)
+                    Dim currentDate As Date = DateSerial(currentYear, currentMonth, currentDay)
 
                     Dim milesIndx As Integer = obj.Fields.FindField("Miles")
                     Dim editedDateIndx As Integer = obj.Fields.FindField("EditedDate")
@@ -68,6 +68,7 @@ Public Class OrangeAddExtension
                     ' The modal dialog blocks until the form closes; the choice comes back through
                     ' CodingTools.addDist.
                     addDist1Form.ShowDialog()
+                    addDist1Form.Dispose()
                     Dim rangeDistChoice As String = CodingTools.addDist.ToString
                     ' These strings must match the AddDistForm list items exactly; any other text
                     ' stores a spacing of 0.
@@ -88,7 +89,7 @@ Public Class OrangeAddExtension
                     Dim currentMonth As Long = Now.Month
                     Dim currentDay As Long = Now.Day
                     Dim currentYear As Long = Now.Year
-                    Dim currentDate As Date = CDate(currentMonth & "/" & currentDay & "/" & currentYear)
+                    Dim currentDate As Date = DateSerial(currentYear, currentMonth, currentDay)
                     Dim createdIndx As Integer = obj.Fields.FindField("CreatedDate")
                     Dim stIdIndx As Integer = obj.Fields.FindField("StreetID")
 
@@ -102,7 +103,7 @@ Public Class OrangeAddExtension
                     Dim currentMonth As Long = Now.Month
                     Dim currentDay As Long = Now.Day
                     Dim currentYear As Long = Now.Year
-                    Dim currentDate As Date = CDate(currentMonth & "/" & currentDay & "/" & currentYear)
+                    Dim currentDate As Date = DateSerial(currentYear, currentMonth, currentDay)
 
                     Dim createdIndx As Integer = obj.Fields.FindField("CreatedDate")
 
@@ -116,7 +117,7 @@ Public Class OrangeAddExtension
                     Dim currentDay As Long = Now.Day
                     Dim currentYear As Long = Now.Year
 
-                    Dim currentDate As Date = CDate(currentMonth & "/" & currentDay & "/" & currentYear)
+                    Dim currentDate As Date = DateSerial(currentYear, currentMonth, currentDay)
 
 
                     Dim EditDateIndex As Integer = obj.Fields.FindField("EditedDate")
@@ -151,7 +152,7 @@ Public Class OrangeAddExtension
             Dim currentDay As Long = Now.Day
             Dim currentYear As Long = Now.Year
 
-            Dim currentDate As Date = CDate(currentMonth & "/" & currentDay & "/" & currentYear)
+            Dim currentDate As Date = DateSerial(currentYear, currentMonth, currentDay)
 
             Dim editIndex As Integer = obj.Fields.FindField("EditedDate")
             obj.Value(editIndex) = currentDate
@@ -160,9 +161,9 @@ Public Class OrangeAddExtension
             Dim lbcsCodeIndx As Integer = obj.Fields.FindField("LBCSCode")
             Dim lbcsSubCodeIndx As Integer = obj.Fields.FindField("LBCSSubCode")
             ' Code and sub-code are both derived from LBCSDesc on every change, overwriting what
-            ' those two fields held.
-            Dim lbcsCode As Integer = CodingTools.GetLBCSCode(CStr(obj.Value(lbcsDescIndx)))
-            Dim lbcsSubCode As Integer = CodingTools.GetLBCSSubCode(CStr(obj.Value(lbcsDescIndx)))
+            ' those two fields held. A null description reads as "" and gives 0 for both.
+            Dim lbcsCode As Integer = CodingTools.GetLBCSCode(obj.Value(lbcsDescIndx) & "")
+            Dim lbcsSubCode As Integer = CodingTools.GetLBCSSubCode(obj.Value(lbcsDescIndx) & "")
             obj.Value(lbcsCodeIndx) = lbcsCode
             obj.Value(lbcsSubCodeIndx) = lbcsSubCode
 
@@ -172,7 +173,7 @@ Public Class OrangeAddExtension
             Dim currentMonth As Long = Now.Month
             Dim currentDay As Long = Now.Day
             Dim currentYear As Long = Now.Year
-            Dim currentDate As Date = CDate(currentMonth & "/" & currentDay & "/" & currentYear)
+            Dim currentDate As Date = DateSerial(currentYear, currentMonth, currentDay)
 
             Dim milesIndx As Integer = obj.Fields.FindField("Miles")
             Dim editedDateIndx As Integer = obj.Fields.FindField("EditedDate")

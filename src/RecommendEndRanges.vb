@@ -95,6 +95,8 @@ Public Class RecommendEndRanges
             Else
                 rangeDist = pFeature.Value(rangeDistIndx)
             End If
+            ' With no spacing chosen there is nothing to suggest.
+            If rangeDist = 0 Then Exit Do
 
             Dim crv1 As ICurve = CType(pFeature.Shape, ICurve)
             ' Example: LeftFrom 101, length 1000 feet, spacing 20 gives 101 + 50 = 151. Math.Round
@@ -119,13 +121,19 @@ Public Class RecommendEndRanges
             If msgResponse = MsgBoxResult.Yes Then
                 'Start an edit operation
                 editor.StartOperation()
-                pFeature.Value(leftToIndx) = startAddr
-                pFeature.Value(rightToIndx) = endAddr
-                pFeature.Store()
+                Try
+                    pFeature.Value(leftToIndx) = startAddr
+                    pFeature.Value(rightToIndx) = endAddr
+                    pFeature.Store()
+                Catch
+                    editor.AbortOperation()
+                    Throw
+                End Try
                 editor.StopOperation("Done!")
             End If
             pFeature = pFeatureCursor.NextFeature
         Loop
+        Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
 
         pActiveView.Refresh()
 

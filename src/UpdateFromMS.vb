@@ -50,8 +50,7 @@ Public Class UpdateFromMS
                 Dim msListItem As String = ""
 
                 While streetReader.Read
-                    ' A code not listed here leaves pJuris2 with the previous row's name, or empty
-                    ' on the first row.
+                    ' A blank code or one not listed here leaves the jurisdiction empty.
                     Select Case streetReader(1)
                         Case "AL"
                             pJuris2 = "Alamance"
@@ -75,6 +74,8 @@ Public Class UpdateFromMS
                             pJuris2 = "Person"
                         Case "NC"
                             pJuris2 = "UNC"
+                        Case Else
+                            pJuris2 = ""
                     End Select
                     ' Each item reads as name, " --- ", then jurisdiction, for example "N Main St
                     ' --- Hillsborough".

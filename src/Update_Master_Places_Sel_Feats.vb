@@ -21,6 +21,10 @@ Public Class Update_Master_Places_Sel_Feats
         CodingTools.m_App = My.ArcMap.Application
 
         Dim addressLayer As IFeatureLayer = CodingTools.FindLayer(CodingTools.m_Map, "Addresses")
+        If addressLayer Is Nothing Then
+            MsgBox("Cannot find <Addresses> layer; Please add and try again...")
+            Exit Sub
+        End If
         Dim pSelFeats As IFeatureSelection = DirectCast(addressLayer, IFeatureSelection)
         Dim pSelFeatsSet As ISelectionSet = pSelFeats.SelectionSet
         ' The selection is checked before any database work, so an empty selection never opens a

@@ -212,6 +212,9 @@ Public Class utils
 
     Public Shared Function GetParcelInfoByAddressLocalID(localid As Integer) As ParcelInfo
         Dim layer As IFeatureLayer = CodingTools.FindLayer(My.ArcMap.Document.FocusMap, "Addresses")
+        If layer Is Nothing Then
+            Return Nothing
+        End If
         Dim fc As IFeatureClass = layer.FeatureClass
         Dim filter As ISpatialFilter = New SpatialFilterClass
         With filter

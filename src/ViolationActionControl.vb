@@ -11,7 +11,7 @@ Public Class ViolationActionControl
 
         If timeperiod <> "" Then
             Dim actiondate As Date = Now
-            Date.TryParse(r.Item("ACTION_DATE").ToString, actiondate)
+            If Not Date.TryParse(r.Item("ACTION_DATE").ToString, actiondate) Then actiondate = Now
             Dim days As Integer = 0
 
             ' A non-numeric TIMEPERIOD leaves the status and due date at their designer text.

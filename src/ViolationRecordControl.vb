@@ -169,8 +169,8 @@ Public Class ViolationRecordControl
         newViolation.Phone1 = txtPhone1.Text
         newViolation.Phone2 = txtPhone2.Text
         newViolation.Email = txtEmail.Text
-        ' The report date is read from the picker.
-        newViolation.DateRecorded = dtpReport.Value
+        ' The report date is read from the picker, which only a new record shows.
+        If dtpReport.Visible Then newViolation.DateRecorded = dtpReport.Value
 
         Return _violation
 

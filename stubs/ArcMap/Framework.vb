@@ -389,6 +389,7 @@ Namespace ESRI.ArcGIS.Editor
         ReadOnly Property CurrentTask As IEditTask
         Sub StartOperation()
         Sub StopOperation(menuText As String)
+        Sub AbortOperation()
     End Interface
 
     Public Interface IEditor2
@@ -406,6 +407,8 @@ Namespace ESRI.ArcGIS.Editor
         Public Shared Property Current As New EditorClass()
         Public Property Editing As Boolean
         Private ReadOnly createTask As New EditTask()
+        Private inOperation As Boolean
+        Private ReadOnly undo As New Stack(Of Action)
 
         Public Event OnCreateFeature As IEditEvents_OnCreateFeatureEventHandler Implements IEditEvents_Event.OnCreateFeature
         Public Event OnChangeFeature As IEditEvents_OnChangeFeatureEventHandler Implements IEditEvents_Event.OnChangeFeature
@@ -424,11 +427,29 @@ Namespace ESRI.ArcGIS.Editor
             RaiseEvent OnCurrentTaskChanged()
         End Sub
 
+        ''' <summary>One operation at a time: starting another before the open one is stopped or aborted fails.</summary>
         Public Sub StartOperation() Implements IEditor.StartOperation
             If Not Editing Then Throw New InvalidOperationException("Not editing")
+            If inOperation Then Throw New InvalidOperationException("An edit operation is already open")
+            inOperation = True
+            undo.Clear()
         End Sub
 
         Public Sub StopOperation(menuText As String) Implements IEditor.StopOperation
+            inOperation = False
+        End Sub
+
+        ''' <summary>Ends the open operation, if any, putting back the values set in it.</summary>
+        Public Sub AbortOperation() Implements IEditor.AbortOperation
+            While undo.Count > 0
+                undo.Pop()()
+            End While
+            inOperation = False
+        End Sub
+
+        ''' <summary>Called as a value is set: inside an operation, keeps how to put the old value back.</summary>
+        Public Sub Recording(restore As Action)
+            If inOperation Then undo.Push(restore)
         End Sub
 
         Public Sub RaiseCreate(obj As IObject)

@@ -180,6 +180,8 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Get
             Set(v As Object)
                 If index < 0 OrElse index >= owner.FieldNames.Count Then Throw New ArgumentOutOfRangeException("index")
+                Dim old As Object = Value(index)
+                ESRI.ArcGIS.Editor.EditorClass.Current.Recording(Sub() values(index) = old)
                 values(index) = If(v, DBNull.Value)
             End Set
         End Property

@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports ArcMapHost
 Imports ESRI.ArcGIS.ArcMapUI
+Imports ESRI.ArcGIS.Editor
 Imports ESRI.ArcGIS.Geodatabase
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -9,14 +10,27 @@ Imports ESRI.ArcGIS.Geodatabase
 ''' <summary>Opens the example map through the ArcMap stand-in's host, as ArcMap does, and reads and sets its features.</summary>
 Public Module Arc
     Public Doc As MapDocument
+    ''' <summary>A feature whose store the geodatabase refuses, as a rule on its class would.</summary>
+    Public Refused As IObject
 
     Public Sub Open()
         Dim here = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
         Dim map = Path.Combine(Path.GetTempPath(), "talriria-test-map.json")
         File.Copy(Path.Combine(here, "orange.json"), map, True)
         Doc = Host.Open(map, GetType(TalriRia.CalcFullAddress).Assembly)
+        Refused = Nothing
+        AddHandler EditorClass.Current.OnChangeFeature, Sub(obj) If obj Is Refused Then Throw New InvalidOperationException("The store was refused")
         Dialogs.Start()
     End Sub
+
+    ''' <summary>Whether a command can still edit: CalcFullAddress rebuilds address 2 in a new edit operation.</summary>
+    Public Function NextCommandEdits() As Boolean
+        Refused = Nothing
+        SetValue("Addresses", 2, "Add_St", DBNull.Value)
+        SelectOnly("Addresses", 2)
+        Click("CalcFullAddress")
+        Return Equals(Value("Addresses", 2, "Add_St"), "130 MAIN ST")
+    End Function
 
     Public Function Feature(layer As String, oid As Integer) As Feature
         Return DirectCast(Doc.Layer(layer).FeatureClass, FeatureClass).Features(oid - 1)

@@ -47,6 +47,10 @@ Public Class EditorTests
         Assert.Equal(Date.Today, Value("Addresses", 2, "EditedDate"))
         Assert.Equal(2000, CInt(Value("Addresses", 2, "LBCSCode")))
         Assert.Equal(2120, CInt(Value("Addresses", 2, "LBCSSubCode")))
+        ' A null description gives no codes.
+        SetValue("Addresses", 1, "LBCSDesc", DBNull.Value)
+        Host.Change("Addresses", 1, "HouseNum=105")
+        Assert.Equal({0, 0}, {CInt(Value("Addresses", 1, "LBCSCode")), CInt(Value("Addresses", 1, "LBCSSubCode"))})
     End Sub
 
     <Fact>

@@ -94,9 +94,14 @@ Public Class MapCommandTests
     <Fact>
     Public Sub CalcAddressWritesTheNumberChosenForTheClickedSpot()
         ' 200 feet along a street numbered from 101 at 20 feet an address: 111 on the left, 112 on the right.
-        Dialogs.Answer(Press("No"))
+        ' A stored spacing of 10 feet gives 121 and 122.
+        Dialogs.Answer(Press("Cancel"), Press("No"))
+        SetValue("Streets", 1, "RangeDistance", 10)
+        Click("CalcAddress", "200", "30")
+        SetValue("Streets", 1, "RangeDistance", 20)
         Dim printed = Click("CalcAddress", "200", "30")
-        Assert.StartsWith("Suggested Left Address: 111" & vbCrLf & "Suggested Right Address: 112", Dialogs.Seen.Single())
+        Assert.StartsWith("Suggested Left Address: 121" & vbCrLf & "Suggested Right Address: 122", Dialogs.Seen(0))
+        Assert.StartsWith("Suggested Left Address: 111" & vbCrLf & "Suggested Right Address: 112", Dialogs.Seen(1))
         Assert.Equal(112, CInt(Value("Addresses", 1, "HouseNum")))
         Assert.Contains("current tool: Editor_EditTool", printed)
     End Sub
@@ -131,5 +136,24 @@ Public Class MapCommandTests
         Assert.Equal({"No roads selected; please select one road and try again.",
                       "More than one road selected; please select only one road and try again.",
                       "You must have 1 address point selected!"}, Dialogs.Seen)
+    End Sub
+
+    <Fact>
+    Public Sub ACommandWhoseStoreIsRefusedEndsItsEditOperation()
+        ' CalcFullAddress reports the refused point and goes on to the next.
+        SelectOnly("Addresses", 1, 2)
+        Refused = Feature("Addresses", 1)
+        Click("CalcFullAddress")
+        Assert.Equal("130 MAIN ST", Value("Addresses", 2, "Add_St"))
+        ' The others stop at the refused feature, and the next command still edits.
+        For Each run In {("Calculate_Overlays_for_Addresses", "Addresses", ""), ("CalcAddress", "Addresses", "No"),
+                         ("Calculate_Overlays_for_Streets", "Streets", ""), ("RecommendEndRanges", "Streets", "Yes"),
+                         ("GetStreetSegmentIDs", "Addresses", "")}
+            SelectOnly("Addresses", 1)
+            Refused = Feature(run.Item2, 1)
+            If run.Item3 <> "" Then Dialogs.Answer(Press(run.Item3))
+            Click(run.Item1, "200", "30")
+            Assert.True(NextCommandEdits(), run.Item1)
+        Next
     End Sub
 End Class

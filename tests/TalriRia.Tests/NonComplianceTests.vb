@@ -45,8 +45,19 @@ Public Class NonComplianceTests
     End Sub
 
     Private Shared Function Row(grid As DataGridView, id As Integer) As Integer
-        Return DirectCast(grid.DataSource, DataTable).Rows.IndexOf(DirectCast(grid.DataSource, DataTable).Select("VIOLATIONID = " & id).Single())
+        Return grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CInt(DirectCast(r.DataBoundItem, DataRowView)("VIOLATIONID")) = id).Index
     End Function
+
+    ''' <summary>Clicks the first shown cell of the row, as a user does.</summary>
+    Private Shared Sub ClickCell(grid As DataGridView, row As Integer)
+        grid.ClearSelection()
+        Dim column = grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Visible).Index
+        Dim cell = grid.GetCellDisplayRectangle(column, row, True)
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, cell.X + 2, cell.Y + 2, 0)
+        For Each handler In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            grid.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(grid, {args})
+        Next
+    End Sub
 
     <Fact>
     Public Sub TheSettingsCommandSavesTheSettingsAndTestsTheConnection()
@@ -86,8 +97,9 @@ Public Class NonComplianceTests
                            record.txtProject.Text = project
                            form.DataGridView1.ClearSelection()
                            Press("Save")(f)
-                           form.DataGridView1.Rows(0).Selected = True
+                           ClickCell(form.DataGridView1, 0)
                            Press("Save")(f)
+                           f.Close()
                        End Sub)
         Click("AddViolation")
         Assert.Equal("SMITH, JOHN" & vbLf & "PO BOX 12" & vbLf & "CHAPEL HILL, NC 27516", owner.Replace(vbCr, "").Trim())
@@ -105,18 +117,19 @@ Public Class NonComplianceTests
     Public Sub AddViolationRecordsASelectedParcelWithoutAnAddress()
         SelectOnly("Addresses")
         Feature("PARCELVIEW", 2).Selected = True
+        SetValue("PARCELVIEW", 2, "OWNER2_LAST", "JONES & CO")
         Dialogs.Answer(Sub(f)
                            Dim form = DirectCast(f, NewNonComplianceForm)
                            Assert.Equal("ATTACHED TO PARCEL", form.ViolationRecordControl1.txtAddress.Text)
                            form.ViolationRecordControl1.txtProject.Text = project
-                           form.DataGridView1.Rows(1).Selected = True
+                           ClickCell(form.DataGridView1, 1)
                            Press("Save")(f)
                        End Sub)
         Click("AddViolation")
         Dim saved = Records(String.Format("PROJECT = '{0}'", project)).Rows.Cast(Of DataRow)().Single()
-        Assert.Equal({"-1", "9870005678", "JONES, MARY", "JONES, PAT", "", "Wrong Address Posted"},
+        Assert.Equal({"-1", "9870005678", "JONES, MARY", "JONES & CO, PAT", "", "Wrong Address Posted"},
                      {"LOCALID", "PIN", "OWNER1", "OWNER2", "SITE_ADDRESS", "NON_COMPLIANCE_TYPE"}.Select(Function(c) saved(c).ToString()))
-        Assert.Contains("JONES, PAT", LetterText(CInt(saved("VIOLATIONID")), "FirstNotice.docx"))
+        Assert.Contains("JONES & CO, PAT", LetterText(CInt(saved("VIOLATIONID")), "FirstNotice.docx"))
     End Sub
 
     <Fact>
@@ -173,9 +186,13 @@ Public Class NonComplianceTests
         Dim form = Application.OpenForms.OfType(Of FindNonComplianceAddressForm)().Single()
         Try
             form.txtProject.Text = project
-            form.dgViolations.Refresh()
-            Assert.Equal(Drawing.Color.Red, form.dgViolations.Rows(Row(form.dgViolations, danger)).DefaultCellStyle.ForeColor)
-            Assert.NotEqual(Drawing.Color.Red, form.dgViolations.Rows(Row(form.dgViolations, calm)).DefaultCellStyle.ForeColor)
+            ' Whichever way the user sorts the rows.
+            For Each direction In {ComponentModel.ListSortDirection.Ascending, ComponentModel.ListSortDirection.Descending}
+                form.dgViolations.Sort(form.dgViolations.Columns("VIOLATIONID"), direction)
+                form.dgViolations.Refresh()
+                Assert.Equal(Drawing.Color.Red, form.dgViolations.Rows(Row(form.dgViolations, danger)).DefaultCellStyle.ForeColor)
+                Assert.NotEqual(Drawing.Color.Red, form.dgViolations.Rows(Row(form.dgViolations, calm)).DefaultCellStyle.ForeColor)
+            Next
             Dim printed = Arc.Capture(Sub() RowHeader(form.dgViolations, Row(form.dgViolations, danger), "OnRowHeaderMouseClick"))
             ' The parcel's envelope (0, 10, 400, 400) made 20% larger about its centre.
             Assert.Contains("refresh view: extent (-40, -29, 440, 439)", printed)
@@ -207,9 +224,10 @@ Public Class NonComplianceTests
                          before = form.pnlActions.Controls.Count
                          Dialogs.Answer(Sub(a)
                                             Dim actions = DirectCast(a, NonComplianceActionForm)
-                                            actions.dgAction.Rows(0).Selected = True
+                                            ClickCell(actions.dgAction, 0)
                                             actions.txtComments.Text = "still no number"
                                             Press("Save")(a)
+                                            a.Close()
                                         End Sub)
                          Press("Add Action")(f)
                          after = form.pnlActions.Controls.Count
@@ -245,8 +263,18 @@ Public Class NonComplianceTests
                      End Sub)
         Assert.True(warned)
         Dim transferred = Records("PARENT_VIOLATION_ID = " & id).Rows.Cast(Of DataRow)().Single()
-        Assert.Equal({"TAYLOR, SAM", "9870001234", "1", project}, {"OWNER1", "PIN", "LOCALID", "PROJECT"}.Select(Function(c) transferred(c).ToString()))
+        Assert.Equal({"TAYLOR, SAM", "9870001234", "1", project, "PENDING"}, {"OWNER1", "PIN", "LOCALID", "PROJECT", "ACTIVITY_STATUS"}.Select(Function(c) transferred(c).ToString()))
         Dim actions = New NCDataAccess().GetViolationRecord(id).Tables(1).Rows.Cast(Of DataRow)()
         Assert.Equal({"Transfer: sold", "Comment: new owner called"}, actions.Select(Function(a) a("ACTION_NAME").ToString() & ": " & a("COMMENTS").ToString()))
+    End Sub
+
+    <Fact>
+    Public Sub AnActionWithoutADateCountsItsDueDateFromNow()
+        Dim actions As New DataTable()
+        For Each c In {"ACTION_NAME", "ACTION_DATE", "COMMENTS", "USER_NAME", "TIMEPERIOD"}
+            actions.Columns.Add(c)
+        Next
+        Dim shown As New ViolationActionControl(actions.Rows.Add("First Letter", DBNull.Value, "", "clerk", "30"))
+        Assert.Equal(("29", Now.AddDays(30).ToShortDateString()), (shown.lblStatus.Text, shown.lblDueDate.Text))
     End Sub
 End Class
