@@ -61,8 +61,9 @@ Public Class CalcAddress
         Dim pAddressPoint As IFeature = pAddLayerSelectionSetCursor.NextFeature
 
         ' Appending "" turns a null field into an empty string, so Trim and the comparison below
-        ' also work on DBNull values.
-        Dim hNum As String = Trim(pAddressPoint.Value(hNumIdx) & "")
+        ' also work on DBNull values. With no point selected there is no number to check; the
+        ' click then reports the selection.
+        Dim hNum As String = If(pAddressPoint Is Nothing, "", Trim(pAddressPoint.Value(hNumIdx) & ""))
 
         If hNum <> "" Then
             'Address point HasValue

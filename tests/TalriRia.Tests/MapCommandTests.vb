@@ -132,7 +132,7 @@ Public Class MapCommandTests
         Click("CalcAddress", "200", "30")
         SelectOnly("Streets", 1)
         SelectOnly("Addresses")
-        Click("CalcAddress", "200", "30")
+        Assert.DoesNotContain("error", Click("CalcAddress", "200", "30"))
         Assert.Equal({"No roads selected; please select one road and try again.",
                       "More than one road selected; please select only one road and try again.",
                       "You must have 1 address point selected!"}, Dialogs.Seen)
