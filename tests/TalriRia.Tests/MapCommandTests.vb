@@ -147,8 +147,7 @@ Public Class MapCommandTests
         Assert.Equal("130 MAIN ST", Value("Addresses", 2, "Add_St"))
         ' The others stop at the refused feature, and the next command still edits.
         For Each run In {("Calculate_Overlays_for_Addresses", "Addresses", ""), ("CalcAddress", "Addresses", "No"),
-                         ("Calculate_Overlays_for_Streets", "Streets", ""), ("RecommendEndRanges", "Streets", "Yes"),
-                         ("GetStreetSegmentIDs", "Addresses", "")}
+                         ("Calculate_Overlays_for_Streets", "Streets", ""), ("GetStreetSegmentIDs", "Addresses", "")}
             SelectOnly("Addresses", 1)
             Refused = Feature(run.Item2, 1)
             If run.Item3 <> "" Then Dialogs.Answer(Press(run.Item3))

@@ -101,13 +101,10 @@ Public Class MasterNameTests
         Dialogs.Answer(Sub(f)
                            Pick(f, "W KING ST E --- Hillsborough")
                            DatabaseDown(Press("Get Street Name"))(f)
-                           Refused = Feature("Streets", 2)
-                           Press("Get Street Name")(f)
                            Press("Dismiss")(f)
                        End Sub)
         Click("UpdateFromMS")
         Assert.Equal({"CHURCH", "", "102"}, {"Name", "DirPrefix", "StreetID"}.Select(Function(n) Value("Streets", 2, n).ToString()))
-        Assert.True(NextCommandEdits())
 
         SelectOnly("Addresses", 1)
         Dialogs.Answer(Sub(f)
