@@ -14,7 +14,8 @@ Public Class DocWriter
     Public Sub WriteLetter(letterName As String, v As Violation)
         'Check for file existance
 
-        Dim newfilename As String = String.Format("{5}_{0}_{1}_{2}_{3}_{4}", v.ViolationID, letterName, Now.Year, Now.Month, Now.Day, If(v.ParcelInformation Is Nothing, "", v.ParcelInformation.PIN))
+        Dim pin As String = If(v.ParcelInformation Is Nothing, "", v.ParcelInformation.PIN)
+        Dim newfilename As String = String.Format("{5}_{0}_{1}_{2}_{3}_{4}", v.ViolationID, letterName, Now.Year, Now.Month, Now.Day, pin)
         Dim originalPath As String = Path.Combine(My.Settings.NonComplianceTemplateFolder, letterName)
         Dim newPath As String = Path.Combine(My.Settings.NonComplianceLettersOutputFolder, (newfilename + ".docx"))
         If Not File.Exists(originalPath) Then
@@ -52,7 +53,7 @@ Public Class DocWriter
             docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.line5))
             regexText = New Regex("INSERT_PIN")
             If regexText.IsMatch(docText) Then
-                docText = regexText.Replace(docText, Security.SecurityElement.Escape(If(v.ParcelInformation Is Nothing, "", v.ParcelInformation.PIN)))
+                docText = regexText.Replace(docText, Security.SecurityElement.Escape(pin))
             End If
             regexText = New Regex("INSERT_SITE_ADDRESS")
             If regexText.IsMatch(docText) Then
