@@ -27,8 +27,8 @@ Public Class CalcFullAddress
         'Search for the selected points
         selPointsFeatureSet.Search(Nothing, False, filterPointFCursor)
 
-        'Start edit operation
-        Dim edoMySketch As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
+        'Get the editor
+        Dim editor As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
 
         'RtStAdd Index
         Dim idxHName As Integer = addrPointFc.Fields.FindField("HouseNum")
@@ -144,7 +144,7 @@ Public Class CalcFullAddress
                 Dim addname = Trim(hname & " " & bname & uname)
 
                 'Start edit operation
-                edoMySketch.StartOperation()
+                editor.StartOperation()
 
                 'Replace old data
                 addressPoint.Value(idxRT) = add
@@ -157,10 +157,10 @@ Public Class CalcFullAddress
                 addressPoint.Store()
 
                 'Stop edit operation
-                edoMySketch.StopOperation("")
+                editor.StopOperation("")
 
             Catch ex As Exception
-                edoMySketch.AbortOperation()
+                editor.AbortOperation()
                 MsgBox(ex.Message)
             End Try
             addressPoint = filterPointFCursor.NextFeature

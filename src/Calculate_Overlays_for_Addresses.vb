@@ -25,8 +25,8 @@ Public Class Calculate_Overlays_for_Addresses
         'Search for the selected AddressPoints
         selAddressPointsFeatureSet.Search(Nothing, False, filterAddressFCursor)
 
-        'Start edit operation
-        Dim edoMySketch As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
+        'Get the editor
+        Dim editor As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
 
         'Track address point geom
         Dim addressPoint As ESRI.ArcGIS.Geodatabase.IFeature
@@ -68,7 +68,7 @@ Public Class Calculate_Overlays_for_Addresses
                 fd = GetFD(addressGeom, map)
 
                 ' Each point is written in its own edit operation, giving one undo step per point.
-                edoMySketch.StartOperation()
+                editor.StartOperation()
 
                 addressPoint.Value(idxZIP) = addzip
                 addressPoint.Value(idxMC) = addmc
@@ -81,13 +81,13 @@ Public Class Calculate_Overlays_for_Addresses
                 addressPoint.Store()
 
                 'Stop edit operation
-                edoMySketch.StopOperation("")
+                editor.StopOperation("")
 
                 addressPoint = filterAddressFCursor.NextFeature
             End While
 
         Catch ex As Exception
-            edoMySketch.AbortOperation()
+            editor.AbortOperation()
             MsgBox(ex.Message)
         End Try
         Runtime.InteropServices.Marshal.ReleaseComObject(filterAddressFCursor)

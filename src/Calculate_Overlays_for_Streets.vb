@@ -47,8 +47,8 @@ Public Class Calculate_Overlays_for_Streets
         Dim mainGeom1 As ESRI.ArcGIS.Geometry.IGeometry5
         Dim mainGeom2 As ESRI.ArcGIS.Geometry.IGeometry5
 
-        'Start edit operation
-        Dim edoMySketch As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
+        'Get the editor
+        Dim editor As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
 
         'Fields Indexes
         Dim idxLeftZipID As Integer = streetFc.Fields.FindField("LeftZip")
@@ -100,7 +100,7 @@ Public Class Calculate_Overlays_for_Streets
             rightAddJuris = GetJuris(leftPointGeom, map)
 
             'Fill the street line with attributes
-            edoMySketch.StartOperation()
+            editor.StartOperation()
             Try
                 streetFeature.Value(idxRightZipID) = leftZip
                 streetFeature.Value(idxLeftZipID) = rightZip
@@ -112,13 +112,13 @@ Public Class Calculate_Overlays_for_Streets
                 'Commit to database
                 streetFeature.Store()
             Catch
-                edoMySketch.AbortOperation()
+                editor.AbortOperation()
                 Runtime.InteropServices.Marshal.ReleaseComObject(filterStreetFCursor)
                 Throw
             End Try
 
             'Stop edit operation
-            edoMySketch.StopOperation("")
+            editor.StopOperation("")
 
             'Flash it
             mainGeom1 = rightPointGeom
