@@ -35,8 +35,8 @@ Public Class CalcAddress
 
         'Check if we don't have any road ('Streets' layer) segment as a feature selected or if we have
         'more than 1 segment selected and display messages if necessary to the user.
-        Dim pSelectedtLayer As IFeatureSelection = sLayer
-        Dim pStLayerSelectionSet As ISelectionSet = pSelectedtLayer.SelectionSet
+        Dim selStreetsLayer As IFeatureSelection = sLayer
+        Dim pStLayerSelectionSet As ISelectionSet = selStreetsLayer.SelectionSet
         If pStLayerSelectionSet.Count = 0 Then
             MsgBox("No roads selected; please select one road and try again.")
             My.ArcMap.Application.CurrentTool = Nothing
@@ -52,8 +52,8 @@ Public Class CalcAddress
         Dim aFc As IFeatureClass = aLayer.FeatureClass
         Dim hNumIdx As Integer = aFc.Fields.FindField("HouseNum")
 
-        Dim pSelectedtLayer2 As IFeatureSelection = aLayer
-        Dim pAddLayerSelectionSet As ISelectionSet = pSelectedtLayer2.SelectionSet
+        Dim selPointsLayer As IFeatureSelection = aLayer
+        Dim pAddLayerSelectionSet As ISelectionSet = selPointsLayer.SelectionSet
         Dim pAddLayerSelectionSetCursor As IFeatureCursor = Nothing
 
         pAddLayerSelectionSet.Search(Nothing, False, pAddLayerSelectionSetCursor)
@@ -103,41 +103,41 @@ Public Class CalcAddress
 
         'Find The street line we're working with
         Dim pStLayerFLayer As IFeatureLayer = FindLayer(map, "Streets")
-        Dim pSelectedtLayer As IFeatureSelection = pStLayerFLayer
+        Dim selStreetsLayer As IFeatureSelection = pStLayerFLayer
 
         'Find the address point we're working with
         Dim pAddLayerFLayer As IFeatureLayer = FindLayer(map, "Addresses")
-        Dim pSelectedtLayer2 As IFeatureSelection = pAddLayerFLayer
+        Dim selPointsLayer As IFeatureSelection = pAddLayerFLayer
 
         'Grab the fields indexes we need
-        Dim filterPointFC As IFeatureClass = pStLayerFLayer.FeatureClass
-        Dim pCreatedPointFC As IFeatureClass = pAddLayerFLayer.FeatureClass
-        Dim leftFromIdx As Integer = filterPointFC.Fields.FindField("LeftFrom")
-        Dim rightFromIdx As Integer = filterPointFC.Fields.FindField("RightFrom")
-        Dim leftToIdx As Integer = filterPointFC.Fields.FindField("LeftTo")
-        Dim rightToIdx As Integer = filterPointFC.Fields.FindField("RightTo")
-        Dim rangeDistanceIdx As Integer = filterPointFC.Fields.FindField("RangeDistance")
-        Dim hNumIdx As Integer = pCreatedPointFC.Fields.FindField("HouseNum")
+        Dim streetFc As IFeatureClass = pStLayerFLayer.FeatureClass
+        Dim addrPointFc As IFeatureClass = pAddLayerFLayer.FeatureClass
+        Dim leftFromIdx As Integer = streetFc.Fields.FindField("LeftFrom")
+        Dim rightFromIdx As Integer = streetFc.Fields.FindField("RightFrom")
+        Dim leftToIdx As Integer = streetFc.Fields.FindField("LeftTo")
+        Dim rightToIdx As Integer = streetFc.Fields.FindField("RightTo")
+        Dim rangeDistanceIdx As Integer = streetFc.Fields.FindField("RangeDistance")
+        Dim hNumIdx As Integer = addrPointFc.Fields.FindField("HouseNum")
 
-        Dim CompileStreetsLayerSelection As ISelectionSet = pSelectedtLayer.SelectionSet
-        Dim CompileAddLayerSelection As ISelectionSet = pSelectedtLayer2.SelectionSet
-        Dim filterPointFCursor As IFeatureCursor = Nothing
+        Dim selStreetsFeatureSet As ISelectionSet = selStreetsLayer.SelectionSet
+        Dim selPointsFeatureSet As ISelectionSet = selPointsLayer.SelectionSet
+        Dim filterStreetFCursor As IFeatureCursor = Nothing
         Dim addFCursor As IFeatureCursor = Nothing
 
-        CompileStreetsLayerSelection.Search(Nothing, False, filterPointFCursor)
-        CompileAddLayerSelection.Search(Nothing, False, addFCursor)
+        selStreetsFeatureSet.Search(Nothing, False, filterStreetFCursor)
+        selPointsFeatureSet.Search(Nothing, False, addFCursor)
 
         ' Selections are counted by walking a cursor, which leaves that cursor spent.
         Dim featCount As Integer = 0
-        Dim pRoadSegment As IFeature = filterPointFCursor.NextFeature
+        Dim pRoadSegment As IFeature = filterStreetFCursor.NextFeature
         Dim pAddressPoint As IFeature
 
         While Not pRoadSegment Is Nothing
             featCount += 1
-            pRoadSegment = filterPointFCursor.NextFeature
+            pRoadSegment = filterStreetFCursor.NextFeature
         End While
 
-        filterPointFCursor = Nothing
+        filterStreetFCursor = Nothing
 
         If featCount <> 1 Then
             MsgBox("You must have 1 street selected!")
@@ -161,10 +161,10 @@ Public Class CalcAddress
 
         ' The counting loops used up the first cursors, so both selections are searched again to
         ' read the single street and point.
-        CompileStreetsLayerSelection.Search(Nothing, False, filterPointFCursor)
-        CompileAddLayerSelection.Search(Nothing, False, addFCursor)
+        selStreetsFeatureSet.Search(Nothing, False, filterStreetFCursor)
+        selPointsFeatureSet.Search(Nothing, False, addFCursor)
 
-        pRoadSegment = filterPointFCursor.NextFeature
+        pRoadSegment = filterStreetFCursor.NextFeature
         Dim streetSeg As ICurve = pRoadSegment.Shape
         Dim segLeftFrom As Double = pRoadSegment.Value(leftFromIdx)
         Dim segRightFrom As Double = pRoadSegment.Value(rightFromIdx)
@@ -311,18 +311,18 @@ Public Class CalcAddress
         pEditor = Nothing
         pEditorUID = Nothing
         pApp = Nothing
-        pSelectedtLayer = Nothing
-        pSelectedtLayer2 = Nothing
+        selStreetsLayer = Nothing
+        selPointsLayer = Nothing
         pStLayerFLayer = Nothing
         pAddLayerFLayer = Nothing
-        filterPointFCursor = Nothing
+        filterStreetFCursor = Nothing
         addFCursor = Nothing
         pRoadSegment = Nothing
         pAddressPoint = Nothing
-        CompileStreetsLayerSelection = Nothing
-        CompileAddLayerSelection = Nothing
-        filterPointFC = Nothing
-        pCreatedPointFC = Nothing
+        selStreetsFeatureSet = Nothing
+        selPointsFeatureSet = Nothing
+        streetFc = Nothing
+        addrPointFc = Nothing
         location = Nothing
         streetSeg = Nothing
         nearestPoint = Nothing
