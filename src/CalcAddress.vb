@@ -199,9 +199,7 @@ Public Class CalcAddress
 
             addDistWarn.ShowDialog()
 
-            Dim distChoice As String = addDist.ToString()
-
-            Select Case distChoice
+            Select Case addDist
                 Case "5.28 feet per Address"
                     numAddress = 5.28
                 Case "20 feet per Address"
@@ -215,9 +213,7 @@ Public Class CalcAddress
 
             addDistWarn.ShowDialog()
 
-            Dim distChoice As String = addDist.ToString()
-
-            Select Case distChoice
+            Select Case addDist
                 Case "5.28 feet per Address"
                     numAddress = 5.28
                 Case "20 feet per Address"

@@ -44,8 +44,6 @@ Public Class Calculate_Overlays_for_Streets
         Dim leftAddJuris As String = ""
 
         Dim rgbColor As ESRI.ArcGIS.Display.IRgbColor
-        Dim mainGeom1 As ESRI.ArcGIS.Geometry.IGeometry5
-        Dim mainGeom2 As ESRI.ArcGIS.Geometry.IGeometry5
 
         'Get the editor
         Dim editor As ESRI.ArcGIS.Editor.IEditor2 = GetEditorFromArcMap(My.ArcMap.Application)
@@ -121,8 +119,6 @@ Public Class Calculate_Overlays_for_Streets
             editor.StopOperation("")
 
             'Flash it
-            mainGeom1 = rightPointGeom
-            mainGeom2 = leftPointGeom
             ' Both sample points flash for 500 ms, so the user can see where each side was read.
             rgbColor = New ESRI.ArcGIS.Display.RgbColor
             rgbColor.Red = 133
@@ -133,9 +129,9 @@ Public Class Calculate_Overlays_for_Streets
             ' operation and leaves this method; streets processed before it are already stored.
             Try
                 'Left point
-                FlashGeometry(mainGeom1, rgbColor, screenDisplay, 500)
+                FlashGeometry(rightPointGeom, rgbColor, screenDisplay, 500)
                 'Right point
-                FlashGeometry(mainGeom2, rgbColor, screenDisplay, 500)
+                FlashGeometry(leftPointGeom, rgbColor, screenDisplay, 500)
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try

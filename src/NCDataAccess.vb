@@ -162,7 +162,7 @@ Public Class NCDataAccess
             sqlStr = "SELECT * FROM NON_COMPLIANCE_ACTIONS where ACTIONID > 1"
 
             sqlConn.Open()
-            Dim sqlComm As New SqlCommand(sqlStr.ToString, sqlConn)
+            Dim sqlComm As New SqlCommand(sqlStr, sqlConn)
             Dim ds As New DataSet
             Dim sqlDA As New SqlDataAdapter(sqlComm)
             sqlDA.Fill(ds)
@@ -195,7 +195,7 @@ Public Class NCDataAccess
             sqlStr = "SELECT * FROM NON_COMPLIANCE_TYPES"
 
             sqlConn.Open()
-            Dim sqlComm As New SqlCommand(sqlStr.ToString, sqlConn)
+            Dim sqlComm As New SqlCommand(sqlStr, sqlConn)
             Dim ds As New DataSet
             Dim sqlDA As New SqlDataAdapter(sqlComm)
             sqlDA.Fill(ds)

@@ -69,10 +69,9 @@ Public Class OrangeAddExtension
                     ' CodingTools.addDist.
                     addDist1Form.ShowDialog()
                     addDist1Form.Dispose()
-                    Dim rangeDistChoice As String = CodingTools.addDist.ToString
                     ' These strings must match the AddDistForm list items exactly; any other text
                     ' stores a spacing of 0.
-                    Select Case rangeDistChoice
+                    Select Case CodingTools.addDist
                         Case "5.28 feet per Address"
                             rangeDist = 5.28
                         Case "20 feet per Address"

@@ -71,8 +71,7 @@ Public Class RecommendEndRanges
             If pFeature.Value(rangeDistIndx).Equals(DBNull.Value) = True Then
                 Dim addDist1Form As New AddDistForm
                 addDist1Form.ShowDialog()
-                Dim rangeDistChoice As String = CodingTools.addDist.ToString
-                Select Case rangeDistChoice
+                Select Case CodingTools.addDist
                     Case "5.28 feet per Address"
                         rangeDist = 5.28
                     Case "20 feet per Address"
@@ -83,8 +82,7 @@ Public Class RecommendEndRanges
             ElseIf pFeature.Value(rangeDistIndx) = 0 Then
                 Dim addDist1Form As New AddDistForm
                 addDist1Form.ShowDialog()
-                Dim rangeDistChoice As String = CodingTools.addDist.ToString
-                Select Case rangeDistChoice
+                Select Case CodingTools.addDist
                     Case "5.28 feet per Address"
                         rangeDist = 5.28
                     Case "20 feet per Address"

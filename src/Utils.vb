@@ -196,11 +196,9 @@ Public Class utils
         End With
 
         Dim cur As IFeatureCursor = fc.Search(filter, False)
-        Dim found As Boolean = False
         Dim f As IFeature = cur.NextFeature()
         If f Is Nothing = False Then
             piout = GetParcelInfo(f)
-            found = True
         End If
         If f IsNot Nothing Then
             Runtime.InteropServices.Marshal.ReleaseComObject(f)
