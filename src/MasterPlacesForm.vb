@@ -11,8 +11,8 @@ Public Class MasterPlacesForm
     ''' </summary>
     Private Sub MPlbx_SelectedIndexChanged(sender As Object, e As EventArgs) Handles MPlbx.SelectedIndexChanged
         If (MPlbx.SelectedIndex > -1) Then
-            Dim ff As String = MPlbx.SelectedItem.ToString()
-            CodingTools.MasterPlaceName = ff
+            Dim listItem As String = MPlbx.SelectedItem.ToString()
+            CodingTools.MasterPlaceName = listItem
             btnAdd.Enabled = True
         End If
     End Sub
@@ -26,21 +26,21 @@ Public Class MasterPlacesForm
         ' match, the last one read wins. A failed query is shown and nothing is written.
         Dim newPlaceID As Long
         Try
-            Dim output As String = ""
-            Dim csb As String = DataUtils.getConnectionString()
+            Dim strSQL As String = ""
+            Dim connString As String = DataUtils.getConnectionString()
             ' The view is owned by a different schema in production than in the other database.
             If My.Settings.isProduction = True Then
-                output = "select PlaceID from gisadmin.MasterPlacesView where PlaceName = @placeName"
+                strSQL = "select PlaceID from gisadmin.MasterPlacesView where PlaceName = @placeName"
             Else
-                output = "select PlaceID from orange.MasterPlacesView where PlaceName = @placeName"
+                strSQL = "select PlaceID from orange.MasterPlacesView where PlaceName = @placeName"
             End If
 
-            Using vwUpdataConnection As New SqlConnection(csb)
+            Using vwConnection As New SqlConnection(connString)
 
-                vwUpdataConnection.Open()
+                vwConnection.Open()
                 Dim vwSetVersionCommand As SqlCommand = DataUtils.GetSetVersionCommand()
-                vwSetVersionCommand.Connection = vwUpdataConnection
-                Dim command As New SqlCommand(output, vwUpdataConnection)
+                vwSetVersionCommand.Connection = vwConnection
+                Dim command As New SqlCommand(strSQL, vwConnection)
                 command.Parameters.AddWithValue("@placeName", If(CodingTools.MasterPlaceName, ""))
 
                 ' The version must be set on the same open connection before the query runs,
@@ -54,7 +54,7 @@ Public Class MasterPlacesForm
                     newPlaceID = dr.Item(0)
 
                 End While
-                vwUpdataConnection.Close()
+                vwConnection.Close()
             End Using
 
         Catch ex As Exception

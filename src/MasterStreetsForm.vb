@@ -13,11 +13,11 @@ Public Class MasterStreetsForm
     ''' </summary>
     Private Sub MSlbx_SelectedIndexChanged(sender As Object, e As EventArgs) Handles MSlbx.SelectedIndexChanged
         If (MSlbx.SelectedIndex > -1) Then
-            Dim ff As String = MSlbx.SelectedItem.ToString()
-            Dim index As Integer = ff.IndexOf("---", 0)
+            Dim listItem As String = MSlbx.SelectedItem.ToString()
+            Dim index As Integer = listItem.IndexOf("---", 0)
             ' index - 1 drops the space that comes before the dashes.
-            CodingTools.fullStreetName = ff.Substring(0, index - 1)
-            jurisName = ff.Substring(((index + 4)), (ff.Length - (index + 4)))
+            CodingTools.fullStreetName = listItem.Substring(0, index - 1)
+            jurisName = listItem.Substring(((index + 4)), (listItem.Length - (index + 4)))
             jurisCode = CodingTools.DecodeJuris(jurisName)
             btnAdd.Enabled = True
 
@@ -26,34 +26,34 @@ Public Class MasterStreetsForm
 
     Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         Dim pFeatureCursor As IFeatureCursor = Nothing
-        Dim effectedRecords As Long = 0
+        Dim matchedRecords As Long = 0
         Dim pEditor As IEditor2
         pEditor = CodingTools.GetEditorFromArcMap(CodingTools.m_App)
         Try
-            Dim output As String = ""
-            Dim csb As String = DataUtils.getConnectionString()
+            Dim strSQL As String = ""
+            Dim connString As String = DataUtils.getConnectionString()
             If My.Settings.isProduction = True Then
                 ' The full name is rebuilt from its trimmed parts joined by single spaces, and it
                 ' must equal the list text exactly. Only the outer ends are trimmed, so a missing
                 ' middle part leaves two spaces.
-                output = "select isnull(DirPrefix,''), Name, isnull([Type],''), isnull(DirSuffix,''), StreetID from gisadmin.MasterStreetsView where " _
+                strSQL = "select isnull(DirPrefix,''), Name, isnull([Type],''), isnull(DirSuffix,''), StreetID from gisadmin.MasterStreetsView where " _
                     + "ltrim(rtrim(ltrim(rtrim(isnull(DirPrefix,''))) + ' ' + ltrim(rtrim(Name)) + ' ' + ltrim(rtrim(isnull([Type],''))) + ' ' +ltrim(rtrim(isnull(DirSuffix,''))))) " _
                     + "= @fullStreetName AND " _
                 + "PrimaryJuris = @jurisCode"
             Else
-                output = "select isnull(DirPrefix,''), Name, isnull([Type],''), isnull(DirSuffix,''), StreetID from orange.MasterStreetsView where " _
+                strSQL = "select isnull(DirPrefix,''), Name, isnull([Type],''), isnull(DirSuffix,''), StreetID from orange.MasterStreetsView where " _
                     + "ltrim(rtrim(ltrim(rtrim(isnull(DirPrefix,''))) + ' ' + ltrim(rtrim(Name)) + ' ' + ltrim(rtrim(isnull([Type],''))) + ' ' +ltrim(rtrim(isnull(DirSuffix,''))))) " _
                     + "= @fullStreetName AND " _
                 + "PrimaryJuris = @jurisCode"
             End If
 
 
-            Using vwUpdataConnection As New SqlConnection(csb)
+            Using vwConnection As New SqlConnection(connString)
 
-                vwUpdataConnection.Open()
+                vwConnection.Open()
                 Dim vwSetVersionCommand As SqlCommand = DataUtils.GetSetVersionCommand()
-                vwSetVersionCommand.Connection = vwUpdataConnection
-                Dim command As New SqlCommand(output, vwUpdataConnection)
+                vwSetVersionCommand.Connection = vwConnection
+                Dim command As New SqlCommand(strSQL, vwConnection)
                 command.Parameters.AddWithValue("@fullStreetName", If(CodingTools.fullStreetName, ""))
                 command.Parameters.AddWithValue("@jurisCode", If(jurisCode, ""))
 
@@ -65,7 +65,7 @@ Public Class MasterStreetsForm
                 ' If several rows match, the last row's values are kept. If none match, nothing is
                 ' written.
                 While dr.Read()
-                    effectedRecords += 1
+                    matchedRecords += 1
 
                     CodingTools.StreetPrefix = dr.Item(0).ToString()
                     CodingTools.StreetName = dr.Item(1).ToString()
@@ -75,9 +75,9 @@ Public Class MasterStreetsForm
 
                 End While
 
-                vwUpdataConnection.Close()
+                vwConnection.Close()
             End Using
-            If effectedRecords = 0 Then
+            If matchedRecords = 0 Then
                 MsgBox("Cannot find <" & CodingTools.fullStreetName & "> in the master streets; nothing was written.")
                 Exit Sub
             End If

@@ -21,65 +21,64 @@ Public Class UpdateFromMS
         Try
             Dim msForm As New MasterStreetsForm
             Dim streetReader As SqlDataReader
-            Dim cmdHolder As String = ""
-            Dim sdeHolder As String = DataUtils.getConnectionString()
+            Dim strSQL As String = ""
+            Dim connString As String = DataUtils.getConnectionString()
 
             ' Production and test read the same view under different schema owners.
             If My.Settings.isProduction Then
                 ' Null parts become empty and the outer trim drops end spaces, but inner gaps
                 ' stay: prefix N, name Main, no type, suffix E gives "N Main  E" with two spaces.
-                cmdHolder = "select ltrim(rtrim(ltrim(rtrim(isnull(DirPrefix,''))) + ' ' + ltrim(rtrim(Name)) + ' ' + ltrim(rtrim(isnull([Type],''))) + ' ' + ltrim(rtrim(isnull(DirSuffix,''))))) as FULLNAME, ltrim(rtrim(isnull(PrimaryJuris,''))) as PrimaryJuris from gisadmin.MasterStreetsView where NAME is not null order by FULLNAME, PrimaryJuris"
+                strSQL = "select ltrim(rtrim(ltrim(rtrim(isnull(DirPrefix,''))) + ' ' + ltrim(rtrim(Name)) + ' ' + ltrim(rtrim(isnull([Type],''))) + ' ' + ltrim(rtrim(isnull(DirSuffix,''))))) as FULLNAME, ltrim(rtrim(isnull(PrimaryJuris,''))) as PrimaryJuris from gisadmin.MasterStreetsView where NAME is not null order by FULLNAME, PrimaryJuris"
             Else
-                cmdHolder = "select ltrim(rtrim(ltrim(rtrim(isnull(DirPrefix,''))) + ' ' + ltrim(rtrim(Name)) + ' ' + ltrim(rtrim(isnull([Type],''))) + ' ' + ltrim(rtrim(isnull(DirSuffix,''))))) as FULLNAME, ltrim(rtrim(isnull(PrimaryJuris,''))) as PrimaryJuris from orange.MasterStreetsView where NAME is not null order by FULLNAME, PrimaryJuris"
+                strSQL = "select ltrim(rtrim(ltrim(rtrim(isnull(DirPrefix,''))) + ' ' + ltrim(rtrim(Name)) + ' ' + ltrim(rtrim(isnull([Type],''))) + ' ' + ltrim(rtrim(isnull(DirSuffix,''))))) as FULLNAME, ltrim(rtrim(isnull(PrimaryJuris,''))) as PrimaryJuris from orange.MasterStreetsView where NAME is not null order by FULLNAME, PrimaryJuris"
             End If
 
-            Using sdeConn As New SqlConnection(sdeHolder)
+            Using sdeConn As New SqlConnection(connString)
                 sdeConn.Open()
 
                 Dim sdeVersionCmd As SqlCommand = DataUtils.GetSetVersionCommand()
                 sdeVersionCmd.Connection = sdeConn
-                Dim sdeStreetCmd As New SqlCommand(cmdHolder, sdeConn)
+                Dim sdeStreetCmd As New SqlCommand(strSQL, sdeConn)
 
                 ' The version command runs first on the same connection, so the street query
                 ' afterwards runs under whatever it sets.
                 sdeVersionCmd.ExecuteNonQuery()
                 streetReader = sdeStreetCmd.ExecuteReader
 
-                Dim pJuris1 As String = ""
-                Dim pJuris2 As String = ""
+                Dim pJuris As String = ""
                 Dim msListItem As String = ""
 
                 While streetReader.Read
                     ' A blank code or one not listed here leaves the jurisdiction empty.
                     Select Case streetReader(1)
                         Case "AL"
-                            pJuris2 = "Alamance"
+                            pJuris = "Alamance"
                         Case "CA"
-                            pJuris2 = "Carrboro"
+                            pJuris = "Carrboro"
                         Case "CC"
-                            pJuris2 = "Chatham"
+                            pJuris = "Chatham"
                         Case "CH"
-                            pJuris2 = "Chapel Hill"
+                            pJuris = "Chapel Hill"
                         Case "DU"
-                            pJuris2 = "Durham Co"
+                            pJuris = "Durham Co"
                         Case "DC"
-                            pJuris2 = "Durham City"
+                            pJuris = "Durham City"
                         Case "HI"
-                            pJuris2 = "Hillsborough"
+                            pJuris = "Hillsborough"
                         Case "ME"
-                            pJuris2 = "Mebane"
+                            pJuris = "Mebane"
                         Case "OC"
-                            pJuris2 = "Orange"
+                            pJuris = "Orange"
                         Case "PE"
-                            pJuris2 = "Person"
+                            pJuris = "Person"
                         Case "NC"
-                            pJuris2 = "UNC"
+                            pJuris = "UNC"
                         Case Else
-                            pJuris2 = ""
+                            pJuris = ""
                     End Select
                     ' Each item reads as name, " --- ", then jurisdiction, for example "N Main St
                     ' --- Hillsborough".
-                    msListItem = streetReader(0) + " --- " + pJuris2
+                    msListItem = streetReader(0) + " --- " + pJuris
                     msForm.MSlbx.Items.Add(msListItem)
 
                 End While

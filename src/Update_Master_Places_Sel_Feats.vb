@@ -38,22 +38,22 @@ Public Class Update_Master_Places_Sel_Feats
         Try
             Dim mpForm As New MasterPlacesForm
             Dim mpReader As SqlDataReader
-            Dim cmdHolder As String = ""
-            Dim sdeHolder As String = DataUtils.getConnectionString()
+            Dim strSQL As String = ""
+            Dim connString As String = DataUtils.getConnectionString()
 
             ' Production and test read the same view under different schema owners.
             If My.Settings.isProduction Then
-                cmdHolder = "select ltrim(rtrim(PlaceName)) from gisadmin.MasterPlacesView order by PlaceName"
+                strSQL = "select ltrim(rtrim(PlaceName)) from gisadmin.MasterPlacesView order by PlaceName"
             Else
-                cmdHolder = "select ltrim(rtrim(PlaceName)) from orange.MasterPlacesView order by PlaceName"
+                strSQL = "select ltrim(rtrim(PlaceName)) from orange.MasterPlacesView order by PlaceName"
             End If
 
-            Using sdeConn As New SqlConnection(sdeHolder)
+            Using sdeConn As New SqlConnection(connString)
                 sdeConn.Open()
 
                 Dim sdeVersionCmd As SqlCommand = DataUtils.GetSetVersionCommand()
                 sdeVersionCmd.Connection = sdeConn
-                Dim sdeMasterPlacesCmd As New SqlCommand(cmdHolder, sdeConn)
+                Dim sdeMasterPlacesCmd As New SqlCommand(strSQL, sdeConn)
 
                 ' The version command runs first on the same connection, so the place query
                 ' afterwards runs under whatever it sets.
