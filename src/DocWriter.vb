@@ -50,7 +50,7 @@ Public Class DocWriter
             regexText = New Regex("HEADER_LINE4")
             docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.Line4))
             regexText = New Regex("HEADER_LINE5")
-            docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.line5))
+            docText = regexText.Replace(docText, Security.SecurityElement.Escape(header.Line5))
             regexText = New Regex("INSERT_PIN")
             If regexText.IsMatch(docText) Then
                 docText = regexText.Replace(docText, Security.SecurityElement.Escape(pin))

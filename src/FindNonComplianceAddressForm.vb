@@ -66,10 +66,10 @@ Public Class FindNonComplianceAddressForm
             If row Is Nothing Then
                 Throw New Exception("Cannot bind non compliance record")
             End If
-            Dim idstring As String = row("PIN").ToString
-            If idstring <> "" Then
+            Dim pin As String = row("PIN").ToString
+            If pin <> "" Then
 
-                utils.ZoomToParcel(String.Format("PIN = '{0}'", idstring))
+                utils.ZoomToParcel(String.Format("PIN = '{0}'", pin))
             Else
                 Throw New Exception("Problem Parsing Violation id")
             End If
@@ -92,9 +92,9 @@ Public Class FindNonComplianceAddressForm
             ' VIOLATIONID must parse as an integer before the detail form can open. The PIN zoom
             ' is skipped when the PIN is empty.
             If Integer.TryParse(row("VIOLATIONID").ToString, violationid) Then
-                Dim idstring As String = row("PIN").ToString
-                If idstring <> "" Then
-                    utils.ZoomToParcel(String.Format("PIN = '{0}'", idstring))
+                Dim pin As String = row("PIN").ToString
+                If pin <> "" Then
+                    utils.ZoomToParcel(String.Format("PIN = '{0}'", pin))
                 End If
                 Dim form As New NonComplianceForm(violationid)
                 form.ShowDialog(Me)

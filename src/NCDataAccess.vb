@@ -8,20 +8,20 @@ Public Class NCDataAccess
     Private connString As String
 
     Public Sub New()
-        Dim connectionString As SqlConnectionStringBuilder = New SqlConnectionStringBuilder()
-        connectionString.DataSource = My.Settings.Server
-        connectionString.InitialCatalog = My.Settings.InitialCatalog
-        connectionString.IntegratedSecurity = True
-        connString = connectionString.ConnectionString
+        Dim builder As SqlConnectionStringBuilder = New SqlConnectionStringBuilder()
+        builder.DataSource = My.Settings.Server
+        builder.InitialCatalog = My.Settings.InitialCatalog
+        builder.IntegratedSecurity = True
+        connString = builder.ConnectionString
     End Sub
 
     Public Sub TestConnection(server As String, catalog As String)
-        Dim connectionString As SqlConnectionStringBuilder = New SqlConnectionStringBuilder()
-        connectionString.DataSource = server
-        connectionString.InitialCatalog = catalog
-        connectionString.IntegratedSecurity = True
+        Dim builder As SqlConnectionStringBuilder = New SqlConnectionStringBuilder()
+        builder.DataSource = server
+        builder.InitialCatalog = catalog
+        builder.IntegratedSecurity = True
 
-        Dim sqlConn As New SqlConnection(connectionString.ConnectionString)
+        Dim sqlConn As New SqlConnection(builder.ConnectionString)
         Using sqlConn
             sqlConn.Open()
             sqlConn.Close()

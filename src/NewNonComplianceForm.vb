@@ -32,10 +32,10 @@ Public Class NewNonComplianceForm
                 newID = da.SaveNewViolation(v)
                 ' An empty ID leaves the form open with no message.
                 If newID <> "" Then
-                    Dim violation As Integer = 0
+                    Dim violationID As Integer = 0
                     ' A non-numeric ID leaves ViolationID at 0, and the letter is still written.
-                    Integer.TryParse(newID, violation)
-                    v.ViolationID = violation
+                    Integer.TryParse(newID, violationID)
+                    v.ViolationID = violationID
                     Dim strLetterName As String = da.GetLetter(1, v.ViolationType)
                     ' With no letter for this type, the save still counts as done.
                     If strLetterName <> "" Then

@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 
 Public Class NonComplianceActionForm
 
-    Public Property ActionTake As Integer = 0
+    Public Property ActionTaken As Integer = 0
     Public Sub New()
         InitializeComponent()
 
@@ -22,7 +22,7 @@ Public Class NonComplianceActionForm
         Try
             If dgAction.SelectedRows.Count = 1 Then
                 Dim rv As DataRowView = TryCast(dgAction.SelectedRows.Item(0).DataBoundItem, DataRowView)
-                ActionTake = CInt(rv("ACTIONID"))
+                ActionTaken = CInt(rv("ACTIONID"))
                 DialogResult = DialogResult.OK
                 Me.Close()
             Else

@@ -48,7 +48,7 @@ Public Class NonComplianceForm
             Dim actionForm As New NonComplianceActionForm
             If actionForm.ShowDialog(Me) = DialogResult.OK Then
                 Dim action As New ViolationAction
-                action.ActionType = actionForm.ActionTake
+                action.ActionType = actionForm.ActionTaken
                 action.ActionDate = Now
                 action.Comments = actionForm.txtComments.Text
                 Dim da As New NCDataAccess

@@ -316,7 +316,7 @@ Public Class Header
     Public Line2 As String = ""
     Public Line3 As String = ""
     Public Line4 As String = ""
-    Public line5 As String = ""
+    Public Line5 As String = ""
     Public Sub AddLine(str As String)
         If str = "" Then Exit Sub
 
@@ -326,7 +326,7 @@ Public Class Header
         If Line2 = "" Then Line2 = str : Exit Sub
         If Line3 = "" Then Line3 = str : Exit Sub
         If Line4 = "" Then Line4 = str : Exit Sub
-        If line5 = "" Then line5 = str : Exit Sub
+        If Line5 = "" Then Line5 = str : Exit Sub
 
     End Sub
 
