@@ -42,18 +42,18 @@ Public Class GetStreetSegmentIDs
         '***Needed to change from assuming one candidate polyline***
         Dim pFeatureCursor As IFeatureCursor = Nothing
         selSet.Search(Nothing, True, pFeatureCursor)
-        Dim pCandedateFeature As IFeature
-        pCandedateFeature = pFeatureCursor.NextFeature
+        Dim pCandidateFeature As IFeature
+        pCandidateFeature = pFeatureCursor.NextFeature
 
         ' CLng throws on a null StreetID or SegmentID, and nothing is written in that case.
-        streetID = CLng(pCandedateFeature.Value(originalStreetIDfield))
-        segmentID = CLng(pCandedateFeature.Value(originalSegIDfield))
+        streetID = CLng(pCandidateFeature.Value(originalStreetIDfield))
+        segmentID = CLng(pCandidateFeature.Value(originalSegIDfield))
         ' Appending "" turns a null into an empty string before Trim, so null name parts are
         ' written to addresses as empty strings.
-        preFix = Trim(pCandedateFeature.Value(originalPrefix) & "")
-        streetName = Trim(pCandedateFeature.Value(originalStreetName) & "")
-        streetType = Trim(pCandedateFeature.Value(originalStreetType) & "")
-        suffix = Trim(pCandedateFeature.Value(originalSuffix) & "")
+        preFix = Trim(pCandidateFeature.Value(originalPrefix) & "")
+        streetName = Trim(pCandidateFeature.Value(originalStreetName) & "")
+        streetType = Trim(pCandidateFeature.Value(originalStreetType) & "")
+        suffix = Trim(pCandidateFeature.Value(originalSuffix) & "")
         Runtime.InteropServices.Marshal.ReleaseComObject(pFeatureCursor)
 
         '*****Now change selection to Addresses.

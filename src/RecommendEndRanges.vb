@@ -22,7 +22,7 @@ Public Class RecommendEndRanges
         Dim pActiveView As IActiveView = pDoc.ActiveView
 
         'Get the street layer
-        Dim editor As IEditor2 = CodingTools.GetEditorFromArcMap(CType(My.ArcMap.Application, IMxApplication))
+        Dim editor As IEditor2 = CodingTools.GetEditorFromArcMap(My.ArcMap.Application)
         Dim streetLayer As IFeatureLayer = CodingTools.FindLayer(pMap, "Streets")
         Dim pSelFeats As IFeatureSelection = DirectCast(streetLayer, IFeatureSelection)
         Dim pSelFeatsSet As ISelectionSet = pSelFeats.SelectionSet

@@ -49,7 +49,7 @@ Partial Class ViolationRecordControl
         Me.chkDanger = New System.Windows.Forms.CheckBox()
         Me.txtLocalID = New System.Windows.Forms.TextBox()
         Me.txtAddress = New System.Windows.Forms.TextBox()
-        Me.txtNonComplainceType = New System.Windows.Forms.TextBox()
+        Me.txtNonComplianceType = New System.Windows.Forms.TextBox()
         Me.Label10 = New System.Windows.Forms.Label()
         Me.txtProject = New System.Windows.Forms.TextBox()
         Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider(Me.components)
@@ -294,12 +294,12 @@ Partial Class ViolationRecordControl
         Me.txtAddress.Size = New System.Drawing.Size(253, 22)
         Me.txtAddress.TabIndex = 54
         '
-        'txtNonComplainceType
+        'txtNonComplianceType
         '
-        Me.txtNonComplainceType.Location = New System.Drawing.Point(136, 52)
-        Me.txtNonComplainceType.Name = "txtNonComplainceType"
-        Me.txtNonComplainceType.Size = New System.Drawing.Size(253, 22)
-        Me.txtNonComplainceType.TabIndex = 55
+        Me.txtNonComplianceType.Location = New System.Drawing.Point(136, 52)
+        Me.txtNonComplianceType.Name = "txtNonComplianceType"
+        Me.txtNonComplianceType.Size = New System.Drawing.Size(253, 22)
+        Me.txtNonComplianceType.TabIndex = 55
         '
         'Label10
         '
@@ -348,7 +348,7 @@ Partial Class ViolationRecordControl
         Me.Controls.Add(Me.picDifferentPIN)
         Me.Controls.Add(Me.txtProject)
         Me.Controls.Add(Me.Label10)
-        Me.Controls.Add(Me.txtNonComplainceType)
+        Me.Controls.Add(Me.txtNonComplianceType)
         Me.Controls.Add(Me.txtAddress)
         Me.Controls.Add(Me.txtLocalID)
         Me.Controls.Add(Me.chkDanger)
@@ -408,7 +408,7 @@ Partial Class ViolationRecordControl
     Friend WithEvents txtDueDate As System.Windows.Forms.TextBox
     Friend WithEvents txtLocalID As System.Windows.Forms.TextBox
     Friend WithEvents txtAddress As System.Windows.Forms.TextBox
-    Friend WithEvents txtNonComplainceType As System.Windows.Forms.TextBox
+    Friend WithEvents txtNonComplianceType As System.Windows.Forms.TextBox
     Friend WithEvents txtLastActionTaken As System.Windows.Forms.TextBox
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents txtProject As System.Windows.Forms.TextBox

@@ -129,19 +129,19 @@ Public Class ViolationRecordControl
             pnlStatus.Visible = False
             dtpReport.Visible = True
             txtReportDate.Visible = False
-            txtNonComplainceType.Text = ""
+            txtNonComplianceType.Text = ""
 
 
         Else
             txtReportDate.Text = v.DateRecorded.ToShortDateString
-            txtNonComplainceType.Text = v.ViolationTypeText
+            txtNonComplianceType.Text = v.ViolationTypeText
             txtDueDate.Text = v.DueDate
             txtLastActionTaken.Text = v.Status
         End If
         ' Only project, comments, danger flag, phones and email stay editable.
         txtLocalID.ReadOnly = True
         txtAddress.ReadOnly = True
-        txtNonComplainceType.ReadOnly = True
+        txtNonComplianceType.ReadOnly = True
         txtReportDate.ReadOnly = True
         txtDueDate.ReadOnly = True
         txtLastActionTaken.ReadOnly = True
